@@ -1,0 +1,2 @@
+Imports WinHound.moduleDataTablesADIF
+Imports WinHound.classMultiQso
