@@ -397,6 +397,42 @@ Partial Public Class controlGraph
         Public Sub New(ByVal sp As Point, ByVal text As String, ByVal alignment As StringAlignment, ByVal rotation As Single, ByVal fg As Color, ByVal bg As Color, ByVal bg_alpha As Byte, ByVal the_font As Font)
             Init(sp, text, alignment, rotation, fg, bg, bg_alpha, the_font, 0)
         End Sub
+        Public Sub Init(ByVal sp As Point, ByVal text As String, ByVal alignment As StringAlignment, ByVal rotation As Single, ByVal fg As Color, ByVal bg As Color, ByVal bg_alpha As Byte, ByVal the_font As Font, ByVal width As Integer)
+            state_origin = sp
+            state_sp = sp
+            state_text = text
+            state_stringformat = New StringFormat
+            state_stringformat.Alignment = alignment
+            state_rotation = rotation
+            state_color_FG = fg
+            state_color_BG = bg
+            state_color_BG_alpha = bg_alpha
+            state_font = the_font
+            state_width = width
+        End Sub
+        ''' <summary>
+        ''' Sets state_rect to the area the text covers when drawn at state_sp: shifted by the
+        ''' alignment, as wide as state_width when one is given, and turned by -state_rotation
+        ''' about state_sp as gdrawGraphText draws it.
+        ''' </summary>
+        Public Sub CalculateBoundingRectangle(ByVal g As Graphics)
+            Dim size As SizeF = g.MeasureString(state_text, state_font)
+            If state_width > 0 Then size.Width = state_width
+            Dim left As Single = 0
+            Select Case state_stringformat.Alignment
+                Case StringAlignment.Center
+                    left = -size.Width / 2
+                Case StringAlignment.Far
+                    left = -size.Width
+            End Select
+            Dim corners() As PointF = {New PointF(left, 0), New PointF(left + size.Width, size.Height)}
+            Dim m As New Drawing2D.Matrix
+            m.Translate(state_sp.X, state_sp.Y)
+            m.Rotate(-state_rotation)
+            m.TransformPoints(corners)
+            state_rect = Rectangle.Round(RectangleF.FromLTRB(Math.Min(corners(0).X, corners(1).X), Math.Min(corners(0).Y, corners(1).Y),
+                                                             Math.Max(corners(0).X, corners(1).X), Math.Max(corners(0).Y, corners(1).Y)))
+        End Sub
         ''' <summary>
         ''' Stores the background and picks black or white text from its colour alone.
         ''' </summary>

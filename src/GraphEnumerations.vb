@@ -33,6 +33,7 @@ Public Enum enumGraphColourScheme As Integer
     Custom
     Military
     CoolBlue
+    Metro_Flat
 End Enum
 
 #End Region

@@ -256,6 +256,10 @@ Public Class classDataSeriesCollection
         Return Nothing
     End Function
 
+    Sub DSC_UpdateXAxisHistogramSize(ByVal samples As Integer, ByVal samplepersecond As Integer)
+        state_ri.ri_xaxis.histogram_size = TimeSpan.FromSeconds(samples / samplepersecond)
+    End Sub
+
     '-----Stats-----
     Private Sub DSC_StatsRebuildAll()
         Dim first As Boolean = False

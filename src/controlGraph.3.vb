@@ -16,8 +16,6 @@ Partial Public Class controlGraph
 
 #Region "Properties"
 
-    Public Property GraphShowStatisticsPanel As Boolean
-
 
     <System.ComponentModel.Category("_03 X-Axis")> _
     <System.ComponentModel.Description("set x-axis autoscale graphheight min pixels")> _

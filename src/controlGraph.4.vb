@@ -271,6 +271,12 @@ Partial Public Class controlGraph
 
     End Sub
 
+    Private Sub gdrawGraph2D_Diamond(ByVal g As Graphics, ByVal sp As Point, ByVal offset As Point, ByVal c As Color, ByVal size As Integer)
+        sp.Offset(offset)
+        ' The corners lie size pixels above, below, left and right of the point.
+        g.FillPolygon(New SolidBrush(c), New Point() {New Point(sp.X, sp.Y - size), New Point(sp.X + size, sp.Y), New Point(sp.X, sp.Y + size), New Point(sp.X - size, sp.Y)})
+    End Sub
+
     Private Sub gdrawGraph2D_ColumnMCA(ByVal g As Graphics, ByVal offset As Point, ByVal s_xminmax As structMinMaxInteger, ByVal s_yminmax As structMinMaxInteger, ByVal s_ylasttop As Integer, ByVal s_height As Integer, ByVal trailingedge As Boolean, ByVal c As structTriColor, ByVal age_pc As Double, ByVal agedcolors As Boolean)
         ' Bar or column chart modified for mountain chart: does not draw horizontal and vertical surrounds for windows
 
@@ -458,7 +464,7 @@ Partial Public Class controlGraph
 
             ' Points outside either axis range get no marker, no error bar and no line or curve
             ' vertex.
-            If dsc.state_ri.ri_xaxis.v_minmax.IsWithinRange(vp.X) And dsc.state_ri.ri_yaxis.v_minmax.IsWithinRange(vp.Y) Then
+            If dsc.state_ri.ri_xaxis.v_minmax.Contains(vp.X) And dsc.state_ri.ri_yaxis.v_minmax.Contains(vp.Y) Then
 
                 ' Draw Point (marker):
                 If show_points = True Then
@@ -592,7 +598,7 @@ Partial Public Class controlGraph
                     End If
 
                     ' The TimeSpan is built from default_margin_R, so it is 10 seconds.
-                    age_pc = age_alldatestamps.PercentWeight(datestamps.Max, New TimeSpan(0, 0, default_margin_R))
+                    age_pc = age_alldatestamps.Percentage(datestamps.Max, New TimeSpan(0, 0, default_margin_R))
 
                     ' A gap of more than one pixel before the next column leaves this column's
                     ' right side exposed, so its trailing edge is drawn down to the bottom.
@@ -622,7 +628,7 @@ Partial Public Class controlGraph
             If _xminmax_last.Min - _xminmax_oldtrailingedge.Max > 1 Then
                 _yzero = gdrawGraph2D_vYTosY(0, dsc.state_ri.ri_yaxis.v_minmax, dsc.state_ri.s_graph_size.Height)
             End If
-            age_pc = age_alldatestamps.PercentWeight(datestamps.Max, New TimeSpan(0, 0, default_margin_R))
+            age_pc = age_alldatestamps.Percentage(datestamps.Max, New TimeSpan(0, 0, default_margin_R))
             gdrawGraph2D_ColumnMCA(g, dsc.state_ri.s_graph_offset, _xminmax_last, _yminmax_last, _yzero, dsc.state_ri.s_graph_size.Height, True, ds.state_visualsettings.series_color, age_pc, agedcolors)
         End If
 
@@ -650,7 +656,7 @@ Partial Public Class controlGraph
         For Each dp In ds.state_arraylist_dp
             datestamp = dp.DP_GetDatestamp(dsc.state_ri.ri_yaxis.v_dimention)
             datestamps.Init(datestamp)
-            age_pc = age_alldatestamps.PercentWeight(datestamps.Max, New TimeSpan(0, 0, default_margin_R))
+            age_pc = age_alldatestamps.Percentage(datestamps.Max, New TimeSpan(0, 0, default_margin_R))
 
             dp.DP_GetValueXY(vp, dsc.state_ri.ri_xaxis.v_dimention, dsc.state_ri.ri_yaxis.v_dimention)
 

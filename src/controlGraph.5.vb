@@ -42,7 +42,7 @@ Partial Class controlGraph
         Dim sp As Point
 
         'transform the value to screen
-        If ri.ri_xaxis.v_minmax.containsValue(v_x) Then
+        If ri.ri_xaxis.v_minmax.Contains(v_x) Then
 
             'calculate the screen point
             sp.X = gdrawGraph2D_vXTosX(v_x, ri.ri_xaxis.v_minmax, ri.s_graph_size.Width)
@@ -88,7 +88,7 @@ Partial Class controlGraph
         Dim sp As Point
 
         'transform the value to screen
-        If ri.ri_xaxis.v_minmax.containsValue(v_x) Then
+        If ri.ri_xaxis.v_minmax.Contains(v_x) Then
 
             'calculate the screen point
             sp.X = gdrawGraph2D_vXTosX(v_x, ri.ri_xaxis.v_minmax, ri.s_graph_size.Width)
@@ -179,7 +179,7 @@ Partial Class controlGraph
         'ticks------------------------------------------------------------
         If show_tick = True Then
             'note: each axis gets one tick only!
-            If ri.ri_yaxis.v_minmax.containsValue(0) = True Then
+            If ri.ri_yaxis.v_minmax.Contains(0) = True Then
 
                 tick_ts.Offset(ri.s_graph_offset)
                 gdrawGraph2D_LineX(g, tick_ts.X, tick_ts.Y, 2, state_graph_visuals.graph_linestyle_axistick)
@@ -260,7 +260,7 @@ Partial Class controlGraph
         Dim sp, tick_ts As Point
 
         'transform the value to screen
-        If ri.ri_yaxis.v_minmax.containsValue(v_y) Then
+        If ri.ri_yaxis.v_minmax.Contains(v_y) Then
 
             'calculate the screen point
             sp.X = 0
@@ -324,7 +324,7 @@ Partial Class controlGraph
             'ticks-----------------------------------------------------------------
             If show_tick = True Then
                 'note: each axis gets one tick only!
-                If ri.ri_xaxis.v_minmax.containsValue(0) = True Then
+                If ri.ri_xaxis.v_minmax.Contains(0) = True Then
 
                     ' Drawn only when 0 is inside the x range, where the y-axis line lies. The
                     ' tick starts two pixels left of the axis position and is two pixels long.
@@ -421,7 +421,7 @@ Partial Class controlGraph
 
             ' Labels whose mapped value falls outside the axis range are skipped and leave
             ' last_rect unchanged.
-            If minmax.containsValue(v) = True Then
+            If minmax.Contains(v) = True Then
 
                 last_rect = gdrawGraphLabel(g, v, _
                                             repeat_labelposition, _

@@ -16,6 +16,13 @@ Public Structure structGraphAxisSettings
     Dim ticks_minmax_seed As structMinMaxInteger ' Maximum and minimum axis tick spacing limits, as actual data range values
     Dim agedcolors As Boolean ' Relates to the line / point colouring. When true the data points are coloured based on the age of the data point along the spectral range. When false each series colour is coloured in turn using the list of available series colours.
 
+    Public Sub Init(ByVal autorange_minmax As Boolean, ByVal autorange_origin As Boolean, ByVal logscale As Boolean, ByVal agedcolors As Boolean)
+        Me.autorange_minmax = autorange_minmax
+        Me.autorange_origin = autorange_origin
+        Me.logscale = logscale
+        Me.agedcolors = agedcolors
+    End Sub
+
 End Structure
 
 ''' <summary>

@@ -80,6 +80,36 @@ Public Structure structGraph2DRenderInformation
         Next
     End Sub
     '
+    Public Sub DimentionGraph(ByVal g As Graphics, ByVal dsc As classDataSeriesCollection, ByVal font_legend As Font, ByVal width As Integer, ByVal height As Integer, ByVal dimentions As structGraph2DDimentions)
+        graph_width = width
+        graph_height = height
+        graph_dimentions = dimentions
+        '
+        'The plot area is what the margins leave.
+        s_graph_offset = New Point(dimentions.margin_L, dimentions.margin_T)
+        s_graph_size = New Size(width - dimentions.margin_L - dimentions.margin_R, height - dimentions.margin_T - dimentions.margin_B)
+        s_graph_rect = New Rectangle(s_graph_offset, s_graph_size)
+        s_graph_midpoint = New Point(s_graph_size.Width \ 2, s_graph_size.Height \ 2)
+        s_graph_plotarea_midpoint = New Point(s_graph_offset.X + s_graph_midpoint.X, s_graph_offset.Y + s_graph_midpoint.Y)
+        s_graph_plotarea_BL = New Point(s_graph_rect.Left, s_graph_rect.Bottom)
+        s_graph_plotarea_TR = New Point(s_graph_rect.Right, s_graph_rect.Top)
+        '
+        BuildSubTitle(dsc)
+        '
+        'The legend is one row in the top margin, just above the plot area. Full names are used
+        'while every entry (ticker, name and gap) fits across the plot area.
+        legend_shown = Not legend_autohide
+        legend_region = New Rectangle(s_graph_offset.X, s_graph_offset.Y - LEGEND_HEIGHTR, s_graph_size.Width, LEGEND_HEIGHTR)
+        Dim legend_width As Single = 0
+        For Each ds As classDataSeries In dsc.state_arraylist_ds
+            legend_width += LEGEND_TICKERWIDTH + g.MeasureString(ds.state_name_full, font_legend).Width + LEGEND_GAP
+        Next
+        legend_useshortnames = legend_width > legend_region.Width
+        '
+        'The info panel takes the left third of the plot area, inset by the gap.
+        infopanel_region = New Rectangle(s_graph_offset.X + LEGEND_GAP, s_graph_offset.Y + LEGEND_GAP, s_graph_size.Width \ 3, s_graph_size.Height - (2 * LEGEND_GAP))
+    End Sub
+    '
     Public Sub DimentionAxes(ByVal dsc As classDataSeriesCollection, ByVal axissettings As structGraph2DAxisSettings)
         ' The x axis is sized from the full width and the y axis from the full height of
         ' s_graph_size, not from the plot area inside the margins.

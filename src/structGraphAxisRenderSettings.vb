@@ -119,6 +119,18 @@ Partial Public Structure structGraphAxisRenderSettings
         Init(axistitle, dimention, dimention_type, unitprefix_base, unitprefix_min, unitprefix_max, unitprefix_preferred, unitpostfix)
     End Sub
     '
+    Public Sub Init(ByVal axistitle As String, ByVal dimention As enumGraphDimention, ByVal dimention_type As enumGraphDimentionType, ByVal unitprefix_base As enumUnitPrefix, ByVal unitprefix_min As enumUnitPrefix, ByVal unitprefix_max As enumUnitPrefix, ByVal unitprefix_preferred As enumUnitPrefix, ByVal unitpostfix As String)
+        s_axistitle = axistitle
+        v_dimention = dimention
+        units_type = dimention_type
+        UpdateBaseUnits(unitprefix_base)
+        units_prefix_min = unitprefix_min
+        units_prefix_max = unitprefix_max
+        units_prefix_preferred = unitprefix_preferred
+        s_unitpostfix = unitpostfix
+        UpdateMXC(1.0, 0.0)
+    End Sub
+    '
     Public Sub UpdateMXC(ByVal mx As Double, ByVal c As Double)
         ' Takes effect at the next DimentionAxis. An axis that has already been dimensioned keeps
         ' its old range.
@@ -319,6 +331,18 @@ Partial Public Structure structGraphAxisRenderSettings
         End If
         '======================================================================================================================
     End Function
+    '
+    Private Sub TryAutoRangeData(ByVal dsc As classDataSeriesCollection, ByVal axissettings As structGraphAxisSettings)
+        If Not axissettings.autorange_minmax Then
+            v_minmax = v_minmax_fixed
+        ElseIf units_type = enumGraphDimentionType.Time Then
+            'A DATETIME axis always ends at NOW() and looks back over the histogram window.
+            v_minmax.Init(Now.Subtract(histogram_size).Ticks, Now.Ticks)
+        Else
+            v_minmax.Init(dsc.stats_dsc_min.DP_GetValue(v_dimention), dsc.stats_dsc_max.DP_GetValue(v_dimention))
+            If axissettings.autorange_origin Then v_minmax.Update(0.0)
+        End If
+    End Sub
     '
     Private Sub TryApplyPassband()
         ' UpdateFrom only widens, so the passband extends v_minmax to cover pb_minmax and never
