@@ -1121,9 +1121,12 @@ Public Class classRadHoundStreamData
                     ' (version, major, build, UID, three mode nibbles, counter), 10 for the five
                     ' flag bytes, 4 for the config CRC, 5 × 22 for the ring buffers, 16 for the
                     ' four HV words and 2 for the battery profile. Changing any field width in the
-                    ' read sequence below must change this number. For any other version,
-                    ' packet_length stays at the 0 set by Reset.
+                    ' read sequence below must change this number.
                     packet_length = 155
+                Case Else
+                    ' Any other version has no known layout, so no checksum can be found.
+                    packet_parseresult = enumPacketParseResult.Error_UnknownPacketVersion
+                    Exit Try
             End Select
 
             ' extract checksum and store in string
@@ -1195,8 +1198,6 @@ Public Class classRadHoundStreamData
 
                     ' set status code for object to success
                     packet_parseresult = enumPacketParseResult.Success
-                ' This is reached only after the checksum test, so a packet of unknown version may
-                ' instead end as Error_BadChecksum.
                 Case Else
                     ' unknown packet version
                     packet_parseresult = enumPacketParseResult.Error_UnknownPacketVersion
