@@ -45,7 +45,7 @@ Public Class formMain
     ''' second close runs toolQuit again, and toolDisconnect then acts only on whatever is still
     ''' connected or logging.
     ''' </summary>
-    Private Sub formMain_Close(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.Closing
+    Private Sub formMain_Close(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         toolQuit()
         If state_threadcomplete = False Then
             e.Cancel = True   'dont allow close

@@ -333,14 +333,14 @@ Partial Public Structure structGraphAxisRenderSettings
     End Function
     '
     Private Sub TryAutoRangeData(ByVal dsc As classDataSeriesCollection, ByVal axissettings As structGraphAxisSettings)
-        If Not axissettings.autorange_minmax Then
-            v_minmax = v_minmax_fixed
-        ElseIf units_type = enumGraphDimentionType.Time Then
+        If units_type = enumGraphDimentionType.Time Then
             'A DATETIME axis always ends at NOW() and looks back over the histogram window.
             v_minmax.Init(Now.Subtract(histogram_size).Ticks, Now.Ticks)
-        Else
+        ElseIf axissettings.autorange_minmax Then
             v_minmax.Init(dsc.stats_dsc_min.DP_GetValue(v_dimention), dsc.stats_dsc_max.DP_GetValue(v_dimention))
             If axissettings.autorange_origin Then v_minmax.Update(0.0)
+        Else
+            v_minmax = v_minmax_fixed
         End If
     End Sub
     '
