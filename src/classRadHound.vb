@@ -24,6 +24,7 @@ Public Class classRadHound
     Private state_mainptr As formMain
     Private WithEvents state_serialport As SerialPort
     Private state_fifo As classFifo
+    Private state_monoreader As Thread
 
     'stream state
     Public state_stream_active As Boolean = True
@@ -151,6 +152,12 @@ Public Class classRadHound
         If Not state_serialport.IsOpen Then
             Try
                 state_serialport.Open()
+                ' Mono never raises DataReceived, so a reader thread does the handler's work.
+                If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso (state_monoreader Is Nothing OrElse Not state_monoreader.IsAlive) Then
+                    state_monoreader = New Thread(AddressOf comThreadMonoReader)
+                    state_monoreader.IsBackground = True
+                    state_monoreader.Start()
+                End If
                 Return True
             Catch ex As Exception
                 state_commanddef.AttemptFailureEvent()
@@ -238,6 +245,21 @@ Public Class classRadHound
     End Sub
 
     ''' <summary>
+    ''' Runs the DataReceived handler for each chunk of bytes that arrives while the port is open.
+    ''' </summary>
+    Private Sub comThreadMonoReader()
+        Try
+            While state_serialport.IsOpen
+                If state_serialport.BytesToRead > 0 Then
+                    comThread_DataReceived(state_serialport, Nothing)
+                End If
+                Thread.Sleep(10)
+            End While
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Runs on the serial port's thread. Exceptions are swallowed so the event thread keeps
     ''' running.
     ''' </summary>
@@ -256,7 +278,7 @@ Public Class classRadHound
             'cleanup and form the basic frame
 
             'return here if care is not taken
-            If e.EventType <> SerialData.Chars Then
+            If e IsNot Nothing AndAlso e.EventType <> SerialData.Chars Then
                 Return
             End If
 

@@ -406,6 +406,8 @@ Public Class formMain
         'Packet
         '
         field_packet.SelectedObject = state_latchedpacket
+        ' The object is the same each time, so the grid is told to read its values again.
+        field_packet.Refresh()
     End Sub
 
     Private Delegate Sub tsafeTerminalAppendDelegate(ByVal txt As String, ByVal fg As Color)
