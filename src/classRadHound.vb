@@ -153,7 +153,7 @@ Public Class classRadHound
             Try
                 state_serialport.Open()
                 ' Mono never raises DataReceived, so a reader thread does the handler's work.
-                If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso (state_monoreader Is Nothing OrElse Not state_monoreader.IsAlive) Then
+                If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso state_monoreader Is Nothing Then
                     state_monoreader = New Thread(AddressOf comThreadMonoReader)
                     state_monoreader.IsBackground = True
                     state_monoreader.Start()
@@ -245,18 +245,19 @@ Public Class classRadHound
     End Sub
 
     ''' <summary>
-    ''' Runs the DataReceived handler for each chunk of bytes that arrives while the port is open.
+    ''' Runs the DataReceived handler for each chunk of bytes that arrives while the port is open,
+    ''' for as long as the program runs.
     ''' </summary>
     Private Sub comThreadMonoReader()
-        Try
-            While state_serialport.IsOpen
-                If state_serialport.BytesToRead > 0 Then
+        Do
+            Try
+                If state_serialport.IsOpen AndAlso state_serialport.BytesToRead > 0 Then
                     comThread_DataReceived(state_serialport, Nothing)
                 End If
-                Thread.Sleep(10)
-            End While
-        Catch ex As Exception
-        End Try
+            Catch ex As Exception
+            End Try
+            Thread.Sleep(10)
+        Loop
     End Sub
 
     ''' <summary>
