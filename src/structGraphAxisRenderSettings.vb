@@ -335,7 +335,8 @@ Partial Public Structure structGraphAxisRenderSettings
     Private Sub TryAutoRangeData(ByVal dsc As classDataSeriesCollection, ByVal axissettings As structGraphAxisSettings)
         If units_type = enumGraphDimentionType.Time Then
             'A DATETIME axis always ends at NOW() and looks back over the histogram window.
-            v_minmax.Init(Now.Subtract(histogram_size).Ticks, Now.Ticks)
+            Dim timenow As DateTime = Now
+            v_minmax.Init(timenow.Subtract(histogram_size).Ticks, timenow.Ticks)
         ElseIf axissettings.autorange_minmax Then
             v_minmax.Init(dsc.stats_dsc_min.DP_GetValue(v_dimention), dsc.stats_dsc_max.DP_GetValue(v_dimention))
             If axissettings.autorange_origin Then v_minmax.Update(0.0)
