@@ -1198,9 +1198,6 @@ Public Class classRadHoundStreamData
 
                     ' set status code for object to success
                     packet_parseresult = enumPacketParseResult.Success
-                Case Else
-                    ' unknown packet version
-                    packet_parseresult = enumPacketParseResult.Error_UnknownPacketVersion
 
             End Select
 
