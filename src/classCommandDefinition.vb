@@ -164,7 +164,7 @@ Public Class classCommandDefinition
         Else
             'build an escaped reply by adding text chars as is for printable ranges, and
             'using the <xyz> notation (in decimal format) for bytes outside of that range
-            While i < state_command.Count And bytearray(i) > 0
+            While i < bytearray.Count AndAlso bytearray(i) > 0
                 curByte = bytearray(i)
                 If curByte > 31 And curByte < 128 Then
                     strBuildFromByteArray &= ChrW(curByte)
@@ -178,11 +178,11 @@ Public Class classCommandDefinition
 
 
     ''' <summary>
-    ''' Milliseconds take at least two digits, so 5 ms shows as ".05" and 250 ms as ".250".
+    ''' Milliseconds take three digits, so 5 ms shows as ".005" and 250 ms as ".250".
     ''' </summary>
     Private Function strDuration(ByVal ts As TimeSpan) As String
         '2014-06-22: changed to accept a time span and removed the side-effect reference (ByRef)
-        Return ts.Hours.ToString("00") + ":" + ts.Minutes.ToString("00") + ":" + ts.Seconds.ToString("00") + "." + ts.Milliseconds.ToString("00")
+        Return ts.Hours.ToString("00") + ":" + ts.Minutes.ToString("00") + ":" + ts.Seconds.ToString("00") + "." + ts.Milliseconds.ToString("000")
     End Function
 
     Public Function strTryGrabBitOfResponse(ByVal start As Integer, ByVal len As Integer) As String

@@ -274,7 +274,6 @@ Public Class classRadHound
             ' The buffer gets 10 spare bytes beyond BytesToRead.
             Dim buffer() As Byte = New Byte(bytestoread + 10) {}
             Dim terminalbuilder As StringBuilder
-            Dim HasStreamLine As Boolean = False
 
             'cleanup and form the basic frame
 
@@ -284,7 +283,7 @@ Public Class classRadHound
             End If
 
             terminalbuilder = New StringBuilder("", bytestoread + 20)
-            state_serialport.Read(buffer, 0, bytestoread)
+            bytestoread = state_serialport.Read(buffer, 0, bytestoread)
 
             For i = 0 To bytestoread - 1
                 Select Case buffer(i)
@@ -298,8 +297,10 @@ Public Class classRadHound
                     Case 10
                     Case 13
                         terminalbuilder.Append(vbCrLf)
-                        If state_stream_active Then
-                            HasStreamLine = True
+                        ' Each line is parsed at its own CR, so the start of the next line in the
+                        ' same chunk goes on into a fresh line buffer.
+                        If state_stream_active And state_stream_parseenabled Then
+                            comThreadParseStreamedLine()
                         End If
                     Case Else
                         ' The stream line keeps growing across events until a CR arrives.
@@ -325,11 +326,6 @@ Public Class classRadHound
             'request a forwarding of this data into the main thread where safe tsafe mechanisms are available.
             If Not state_mainptr Is Nothing Then
                 state_mainptr.tsafeTerminalAppend(terminalbuilder.ToString, Drawing.Color.DarkRed)
-            End If
-
-            ' At most one parse runs per event, and only after the whole chunk has been handled.
-            If HasStreamLine And state_stream_parseenabled Then
-                comThreadParseStreamedLine()
             End If
 
         Catch ex As Exception

@@ -707,10 +707,10 @@ Public Class formMain
         If Not File.Exists(state_datalog_filename) Then
             Try
                 'create file with header line
-                Dim tw As New StreamWriter(state_datalog_filename, False)
-                tw.WriteLine(state_latchedpacket.csvHeaderColumns)  'write header line
-                tw.Flush()
-                tw.Close()
+                Using tw As New StreamWriter(state_datalog_filename, False)
+                    tw.WriteLine(state_latchedpacket.csvHeaderColumns)  'write header line
+                    tw.Flush()
+                End Using
             Catch ex As Exception
                 Return False
             End Try
@@ -727,18 +727,22 @@ Public Class formMain
                 ' record, so the file is not held open between packets.
                 If datalogTryCreateNewFile() = True Then
                     'file exists! we can append to it... lets good (hope nothing has happened to the disk!)
-                    Dim tw As New StreamWriter(state_datalog_filename, True)
-                    tw.WriteLine(state_latchedpacket.csvRecord)
-                    tw.Flush()
-                    tw.Close()
+                    Using tw As New StreamWriter(state_datalog_filename, True)
+                        tw.WriteLine(state_latchedpacket.csvRecord)
+                        tw.Flush()
+                    End Using
 
-                    ' Only records written without an exception are counted. A failed write leaves
-                    ' the count and the logging state unchanged.
+                    ' Only records written without an exception are counted. A failed write stops
+                    ' logging and says so.
                     state_logcounter = state_logcounter + 1
+                Else
+                    Throw New IOException("log file could not be created")
                 End If
             End If
         Catch ex As Exception
             'lost the log file!
+            state_isLogging = False
+            MsgBox("Unable to write to log file. Logging stopped!")
         End Try
     End Sub
 End Class

@@ -38,7 +38,7 @@ Module moduleCSV
         '
         For i = 0 To total - 1
             If (names(i) IsNot Nothing) Then
-                If (i > 0) Then colnames = colnames & ", "
+                If (colnames <> "") Then colnames = colnames & ", "
                 colnames = colnames & names(i)
             End If
         Next

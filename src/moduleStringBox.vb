@@ -50,11 +50,11 @@ Module moduleStringBox
             ' Text no longer than minlinelen becomes the final line whole.
             If (i < source.Length) Then
                 '
-                Do Until (i >= (source.Length - 1)) Or (source(i) = " ")
+                Do Until (i >= source.Length) OrElse (source(i) = " ")
                     i += 1
                 Loop
                 '
-                Do Until (i >= (source.Length - 1)) Or (source(i) <> " ")
+                Do Until (i >= source.Length) OrElse (source(i) <> " ")
                     i += 1
                 Loop
                 '

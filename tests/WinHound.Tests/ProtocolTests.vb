@@ -60,6 +60,12 @@ Public Class CsvTests
         Assert.Equal({"UID", "CFGCRC"}, columns.Skip(7).Take(2))
         Assert.Equal({"GrossNew", "GrossMean", "GrossRingN", "GrossRingMax", "GrossUnits", "AlphaNew"}, columns.Skip(18).Take(6))
         Assert.Equal({"HVUnits", "HV_Limiter", "HV_Desired", "HV_Expected", "HV_Tolerance", "BAT_Profile"}, columns.Skip(42))
+        Assert.Equal("b, c", csvLibHeaderColumns({Nothing, "b", "c"}, 3))
+    End Sub
+
+    <Fact>
+    Sub WordWrapKeepsTheLastWordWhole()
+        Assert.Equal("one " & vbCrLf & "two " & vbCrLf & "three", StringBoxWordWrap("", "", "one two three", "", 3))
     End Sub
 End Class
 
@@ -86,6 +92,20 @@ Public Class CommandDefinitionTests
         Assert.Equal(34, d.state_bytestosend)
         Assert.Equal(13, CInt(d.state_command(33)))
         Assert.Equal(0, CInt(d.state_command(34)))
+    End Sub
+
+    <Fact>
+    Sub ResponseIsShownUpToItsFirstZeroByte()
+        Dim d As New classCommandDefinition(35, 4096)
+        For i As Integer = 0 To 39
+            d.state_response(i) = 65
+        Next
+        d.state_response(40) = 7
+        Assert.Equal(New String("A"c, 40) & "<007>", d.TheResponse)
+        For i As Integer = 0 To 4095
+            d.state_response(i) = 66
+        Next
+        Assert.Equal(New String("B"c, 4096), d.TheResponse)
     End Sub
 
     <Fact>

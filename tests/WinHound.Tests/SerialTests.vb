@@ -79,6 +79,11 @@ Public Class SerialTests
             Assert.Equal(1, rh.state_comstats.stream_failed)
             Assert.False(rh.state_packetarrived)
 
+            Device(line & vbCr & vbLf & line.Substring(0, 80))
+            Device(line.Substring(80) & vbCr & vbLf)
+            Assert.Equal(3, rh.state_comstats.stream_parsed)
+            Assert.Equal(1, rh.state_comstats.stream_failed)
+
             Assert.False(rh.state_syncmatch)
             Device("+++" & vbCr & vbLf & " > ")
             Assert.True(rh.state_syncmatch)
