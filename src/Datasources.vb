@@ -406,6 +406,7 @@ Public Class classDataSeries
 
     Public Sub DS_ClearData()
         state_arraylist_dp.Clear()
+        Call DS_StatsRefreshAll()
     End Sub
 
     Public Function DS_CountDataPoints() As Integer

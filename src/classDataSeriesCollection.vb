@@ -39,12 +39,14 @@ Public Class classDataSeriesCollection
         Dim dstarget As classDataSeries = DSC_TryGetDataSeriesByIndex(series)
         If dstarget IsNot Nothing Then
             dstarget.DS_ClearData()
+            DSC_StatsRebuildAll()
         End If
     End Sub
     Sub DSC_ClearAllData()
         For Each ds As classDataSeries In state_arraylist_ds
             ds.DS_ClearData()
         Next
+        DSC_StatsRebuildAll()
     End Sub
     Function DSC_CountSeries() As Integer
         Return state_arraylist_ds.Count

@@ -111,29 +111,31 @@ Partial Public Class controlGraph
             If tobj.state_color_BG <> Color.Transparent Then
                 ' The fill takes its alpha from state_color_BG_alpha; the alpha of state_color_BG
                 ' itself is ignored.
-                g.FillRectangle(New SolidBrush(System.Drawing.Color.FromArgb(tobj.state_color_BG_alpha,
+                Using brush_BG As New SolidBrush(System.Drawing.Color.FromArgb(tobj.state_color_BG_alpha,
                                                                           tobj.state_color_BG.R,
                                                                           tobj.state_color_BG.G,
                                                                           tobj.state_color_BG.B)
-                                              ),
-                                tobj.state_rect
-                               )
+                                              )
+                    g.FillRectangle(brush_BG, tobj.state_rect)
+                End Using
             End If
 
             ' GDI+ turns positive angles clockwise, so negating makes a positive state_rotation
             ' turn the text anticlockwise. The rotation and translation are undone in reverse
             ' order, which returns the Graphics transform to its previous state for later drawing.
+            Dim brush_FG As New SolidBrush(tobj.state_color_FG)
             If tobj.state_rotation <> 0 Then
                 g.TranslateTransform(tobj.state_sp.X, tobj.state_sp.Y)
                 g.RotateTransform(-tobj.state_rotation, Drawing2D.MatrixOrder.Prepend)
                 ' The translation has moved the origin to state_sp, so the text is drawn at 0,0.
-                g.DrawString(tobj.state_text, tobj.state_font, New SolidBrush(tobj.state_color_FG), New Point(0, 0), tobj.state_stringformat)
+                g.DrawString(tobj.state_text, tobj.state_font, brush_FG, New Point(0, 0), tobj.state_stringformat)
                 g.RotateTransform(tobj.state_rotation, Drawing2D.MatrixOrder.Prepend)
                 g.TranslateTransform(-tobj.state_sp.X, -tobj.state_sp.Y)
 
             Else
-                g.DrawString(tobj.state_text, tobj.state_font, New SolidBrush(tobj.state_color_FG), tobj.state_sp, tobj.state_stringformat)
+                g.DrawString(tobj.state_text, tobj.state_font, brush_FG, tobj.state_sp, tobj.state_stringformat)
             End If
+            brush_FG.Dispose()
 
         End If
         Return tobj.state_rect
@@ -175,7 +177,9 @@ Partial Public Class controlGraph
             c2 = c1
         End If
 
-        g.FillRectangle(New SolidBrush(c1), sp.X, sp.Y, box_size, box_size)
+        Using brush_box As New SolidBrush(c1)
+            g.FillRectangle(brush_box, sp.X, sp.Y, box_size, box_size)
+        End Using
 
         Dim lpenBG As Pen
         Dim _rect As New Rectangle
@@ -192,6 +196,7 @@ Partial Public Class controlGraph
             g.DrawLine(lpenBG, _tick.X + 4, _tick.Y + 2, _tick.X + 4, _tick.Y + 4)
             g.DrawLine(lpenBG, _tick.X + 5, _tick.Y + 1, _tick.X + 5, _tick.Y + 3)
             g.DrawLine(lpenBG, _tick.X + 6, _tick.Y + 0, _tick.X + 6, _tick.Y + 2)
+            lpenBG.Dispose()
 
         End If
 
@@ -228,6 +233,7 @@ Partial Public Class controlGraph
         sp2.Y = sp1.Y + height + 0.1F ' fix bug in VB.NET, cannot handle 1 pixel wide line
 
         g.DrawLine(pen, sp1, sp2)
+        pen.Dispose()
     End Sub
 
     Private Sub gdrawGraph2D_LineY(ByVal g As Graphics, ByVal sX As Integer, ByVal sY As Integer, ByVal width As Integer, ByVal linevisualstyle As structGraphVisualSettingsLine)
@@ -240,6 +246,7 @@ Partial Public Class controlGraph
         sp2.Y = sp1.Y
 
         g.DrawLine(pen, sp1, sp2)
+        pen.Dispose()
     End Sub
 
     Private Sub gdrawGraph2D_Pixel(ByVal g As Graphics, ByVal sp As Point, ByVal offset As Point, ByVal c As Color)
@@ -308,7 +315,9 @@ Partial Public Class controlGraph
         ' Screen Y grows downward, so the body fills from the top pixel down to s_height.
         _rect.Height = s_height - _rect.Y + 1
         _rect.Offset(offset)
-        g.FillRectangle(New SolidBrush(c1), _rect)
+        Using brush_c1 As New SolidBrush(c1)
+            g.FillRectangle(brush_c1, _rect)
+        End Using
 
         If c2 <> c1 Then
             ' The c2 band covers the spread between the highest and lowest value in the column. It
@@ -319,12 +328,15 @@ Partial Public Class controlGraph
                 _rect.Width = actualwidth 'full window including right overhang
                 _rect.Height = b - t
                 _rect.Offset(offset)
-                g.FillRectangle(New SolidBrush(c2), _rect)
+                Using brush_c2 As New SolidBrush(c2)
+                    g.FillRectangle(brush_c2, _rect)
+                End Using
             End If
         End If
         ' draw top
         If c3 <> c1 Then
             Dim p1, p2 As PointF
+            Dim pen_c3 As New Pen(c3)
             ' If the previous column was taller, the connecting edge sits in the previous column's
             ' last pixel; otherwise it sits in this column's first pixel. This keeps the step line
             ' on the taller side.
@@ -343,7 +355,7 @@ Partial Public Class controlGraph
             p1 = PointF.Add(p1, New SizeF(offset.X, offset.Y))
             p2 = PointF.Add(p2, New SizeF(offset.X, offset.Y))
 
-            g.DrawLine(New Pen(c3), p1, p2)
+            g.DrawLine(pen_c3, p1, p2)
 
             If trailingedge Then
                 p1.X = s_xminmax.Max
@@ -353,7 +365,7 @@ Partial Public Class controlGraph
                 ' top of right side
                 p1 = PointF.Add(p1, New SizeF(offset.X, offset.Y))
                 p2 = PointF.Add(p2, New SizeF(offset.X, offset.Y))
-                g.DrawLine(New Pen(c3), p1, p2)
+                g.DrawLine(pen_c3, p1, p2)
 
             End If
 
@@ -366,7 +378,8 @@ Partial Public Class controlGraph
             p1 = PointF.Add(p1, New SizeF(offset.X, offset.Y))
             p2 = PointF.Add(p2, New SizeF(offset.X, offset.Y))
 
-            g.DrawLine(New Pen(c3), p1, p2)
+            g.DrawLine(pen_c3, p1, p2)
+            pen_c3.Dispose()
         End If
     End Sub
 
@@ -545,6 +558,8 @@ Partial Public Class controlGraph
                 g.DrawCurve(pen_Line, points, 0.35)
             End If
         End If
+        pen_Line.Dispose()
+        pen_errorbar.Dispose()
 
         g.SmoothingMode = Drawing2D.SmoothingMode.Default ' default reset
     End Sub

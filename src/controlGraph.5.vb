@@ -703,7 +703,9 @@ Partial Class controlGraph
 
         'draw and parition the canvas-------------------------------------------------------------
         g.Clear(state_graph_visuals.colour_graph_surround_BK)
-        g.FillRectangle(New SolidBrush(state_graph_visuals.colour_graph_plotarea_BK), dsc.state_ri.s_graph_rect)
+        Using brush_plotarea As New SolidBrush(state_graph_visuals.colour_graph_plotarea_BK)
+            g.FillRectangle(brush_plotarea, dsc.state_ri.s_graph_rect)
+        End Using
 
 
         'draw the passband-------------------------------------------
@@ -853,6 +855,7 @@ Partial Class controlGraph
         End If
 
         timer = Nothing
+        g.Dispose()
 
     End Sub
 

@@ -613,12 +613,14 @@ Partial Public Class controlGraph
       Me.gdrawGraphText(imageGraphics, New structTextObject(New Point(graphBitmap.Width, 0), Now.ToString(GRAPH_DATEFORMAT_DTZ), StringAlignment.Far, Color.Red, font_normal))
       Me.gdrawGraphText(imageGraphics, New structTextObject(New Point(graphBitmap.Width, default_margin_R), AboutVersion, StringAlignment.Far, Color.LightGray, font_normal))
       Me.gdrawGraphText(imageGraphics, New structTextObject(New Point(graphBitmap.Width, 20), AboutCopyright, StringAlignment.Far, Color.LightGray, font_normal))
+      imageGraphics.Dispose()
 
-      ' Clipboard access needs an STA thread. Any exception here ends the copy without a message,
+      ' Clipboard access needs an STA thread. Any exception here ends the copy with a message,
       ' and one thrown by SetImage comes after the clipboard was already cleared.
       System.Windows.Forms.Clipboard.Clear()
       System.Windows.Forms.Clipboard.SetImage(graphBitmap)
     Catch ex As Exception
+      MsgBox("Unable to copy the graph to the clipboard.")
     End Try
   End Sub
 

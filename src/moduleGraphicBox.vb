@@ -64,6 +64,7 @@ Module moduleGraphicBox
                     New Rectangle(0, 0, the_image.Width, the_image.Height), _
                     0, 0, the_image.Width, the_image.Height, _
                     GraphicsUnit.Pixel, attributes)
+        attributes.Dispose()
         ' 
     End Sub
 
@@ -79,7 +80,9 @@ Module moduleGraphicBox
         s_f.Alignment = align
         ' The hint is set on g itself and stays in effect for later drawing on the same Graphics.
         g.TextRenderingHint = renderhint
-        g.DrawString(the_text, the_font, New SolidBrush(the_color), sX, sY, s_f)
+        Dim brush As New SolidBrush(the_color)
+        g.DrawString(the_text, the_font, brush, sX, sY, s_f)
+        brush.Dispose()
         s_f.Dispose()
         '
     End Sub
@@ -92,14 +95,16 @@ Module moduleGraphicBox
                                       ByVal s_y1 As Integer, ByVal s_y2 As Integer, _
                                       ByVal bk As Color)
         '
+        Dim brush As New SolidBrush(bk)
         If (s_y1 < s_y2) Then
             ' y1 and y2 may come in either order: the top is the smaller and the height their
             ' difference. Example: y1 50, y2 20 fills from y 20 with height 30. s_dx is a width,
             ' not an end x.
-            g.FillRectangle(New SolidBrush(bk), s_x1, s_y1, s_dx, (s_y2 - s_y1))
+            g.FillRectangle(brush, s_x1, s_y1, s_dx, (s_y2 - s_y1))
         Else
-            g.FillRectangle(New SolidBrush(bk), s_x1, s_y2, s_dx, (s_y1 - s_y2))
+            g.FillRectangle(brush, s_x1, s_y2, s_dx, (s_y1 - s_y2))
         End If
+        brush.Dispose()
         '
     End Sub
 
@@ -135,10 +140,12 @@ Module moduleGraphicBox
         Dim f As Integer
         '
         '   Clip the top right corner
+        Dim pen As New Pen(bg)
         For f = 0 To dy - 1
-            g.DrawLine(New Pen(bg), (r.Right - dx), (r.Top + f), (r.Right), (r.Top + f))
+            g.DrawLine(pen, (r.Right - dx), (r.Top + f), (r.Right), (r.Top + f))
             dx -= 1
         Next
+        pen.Dispose()
         '
     End Sub
 
@@ -152,10 +159,12 @@ Module moduleGraphicBox
         Dim dx As Integer = r.Height
         '
         '   Clip the top right corner
+        Dim pen As New Pen(bg)
         For f = 0 To r.Height - 1
-            g.DrawLine(New Pen(bg), (r.Right - dx), (r.Top + f), (r.Right), (r.Top + f))
+            g.DrawLine(pen, (r.Right - dx), (r.Top + f), (r.Right), (r.Top + f))
             dx -= 1
         Next
+        pen.Dispose()
         '
     End Sub
 

@@ -86,6 +86,16 @@ Public Class AxisTests
     End Sub
 
     <Fact>
+    Sub ClearingDataResetsTheCollectionStats()
+        For Each clear As Action(Of classDataSeriesCollection) In {Sub(c) c.DSC_ClearData(0), Sub(c) c.DSC_ClearAllData()}
+            Dim dsc As classDataSeriesCollection = Collection(10, 60, 110)
+            clear(dsc)
+            Assert.Equal(0, dsc.stats_dsc_count)
+            Assert.Equal({0.0, 0.0}, {dsc.stats_dsc_min.dv_y.valued, dsc.stats_dsc_max.dv_y.valued})
+        Next
+    End Sub
+
+    <Fact>
     Sub TimeAxisEndsNowAndSpansTheHistogramWindow()
         Dim dsc As classDataSeriesCollection = Collection(1, 2)
         dsc.DSC_UpdateXAxisHistogramSize(120, 2)
