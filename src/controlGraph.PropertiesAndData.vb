@@ -17,7 +17,7 @@ Partial Public Class controlGraph
 #Region "Properties"
 
 
-    <System.ComponentModel.Category("_03 X-Axis")> _
+    <System.ComponentModel.Category(PROPERTYGROUP_XAXIS)> _
     <System.ComponentModel.Description("set x-axis autoscale graphheight min pixels")> _
      Public Property GraphXAxisAutoScaleGraphHeightMin As Integer
         Get
@@ -40,7 +40,7 @@ Partial Public Class controlGraph
     End Property
 
 
-    <System.ComponentModel.Category("_03 X-Axis")> _
+    <System.ComponentModel.Category(PROPERTYGROUP_XAXIS)> _
     <System.ComponentModel.Description("set xaxis autoscale graphheight max pixels")> _
     Public Property GraphXAxisAutoScaleGraphHeightMax As Integer
         Get
@@ -62,7 +62,7 @@ Partial Public Class controlGraph
     End Property
 
 
-    <System.ComponentModel.Category("_03 X-Axis")> _
+    <System.ComponentModel.Category(PROPERTYGROUP_XAXIS)> _
      <System.ComponentModel.Description("set x-axis autoscale tickseed min")> _
   Public Property GraphXAxisAutoScaleTickSeedMin As Integer
         Get
@@ -83,7 +83,7 @@ Partial Public Class controlGraph
 
     End Property
 
-    <System.ComponentModel.Category("_03 X-Axis")> _
+    <System.ComponentModel.Category(PROPERTYGROUP_XAXIS)> _
       <System.ComponentModel.Description("set x-axis autoscale tickseed max")> _
     Public Property GraphXAxisAutoScaleTickSeedMax As Integer
         Get
@@ -105,7 +105,7 @@ Partial Public Class controlGraph
     End Property
 
 
-    <System.ComponentModel.Category("_03 X-Axis")> _
+    <System.ComponentModel.Category(PROPERTYGROUP_XAXIS)> _
       <System.ComponentModel.Description("x-axis dimention display type")> _
       Public Property GraphXAxisDimentionType As enumGraphDimentionType
         Get
@@ -117,7 +117,7 @@ Partial Public Class controlGraph
     End Property
 
 
-    <System.ComponentModel.Category("_04 Y-Axis")> _
+    <System.ComponentModel.Category(PROPERTYGROUP_YAXIS)> _
     <System.ComponentModel.Description("minimum y-axis value. this overrides any auto ranged minimum value")> _
     Public Property GraphYAxisMin As Double
         Get
@@ -130,7 +130,7 @@ Partial Public Class controlGraph
         End Set
     End Property
 
-    <System.ComponentModel.Category("_04 Y-Axis")> _
+    <System.ComponentModel.Category(PROPERTYGROUP_YAXIS)> _
      <System.ComponentModel.Description("maximum y-axis value. this overrides any auto ranged maximum value")> _
      Public Property GraphYAxisMax As Double
         Get
@@ -142,7 +142,7 @@ Partial Public Class controlGraph
     End Property
 
 
-    <System.ComponentModel.Category("_04 Y-Axis")> _
+    <System.ComponentModel.Category(PROPERTYGROUP_YAXIS)> _
      <System.ComponentModel.Description("y-axis title")> _
      Public Property GraphYAxisTitle As String
         Get
@@ -156,7 +156,7 @@ Partial Public Class controlGraph
     End Property
 
 
-    <System.ComponentModel.Category("_04 Y-Axis")> _
+    <System.ComponentModel.Category(PROPERTYGROUP_YAXIS)> _
   <System.ComponentModel.Description("y-axis unit base prefix")> _
   Public Property GraphYAxisUnitBasePrefix() As enumUnitPrefix
         Get
@@ -167,7 +167,7 @@ Partial Public Class controlGraph
         End Set
     End Property
 
-    <System.ComponentModel.Category("_04 Y-Axis")> _
+    <System.ComponentModel.Category(PROPERTYGROUP_YAXIS)> _
        <System.ComponentModel.Description("y-axis min scaled unit")> _
        Public Property GraphYAxisUnitScaleMin() As enumUnitPrefix
         Get
@@ -178,7 +178,7 @@ Partial Public Class controlGraph
         End Set
     End Property
 
-    <System.ComponentModel.Category("_04 Y-Axis")> _
+    <System.ComponentModel.Category(PROPERTYGROUP_YAXIS)> _
        <System.ComponentModel.Description("y-axis max scaled unit")> _
        Public Property GraphYAxisUnitScaleMax() As enumUnitPrefix
         Get
@@ -189,7 +189,7 @@ Partial Public Class controlGraph
         End Set
     End Property
 
-    <System.ComponentModel.Category("_04 Y-Axis")> _
+    <System.ComponentModel.Category(PROPERTYGROUP_YAXIS)> _
        <System.ComponentModel.Description("y-axis preferred display unit")> _
        Public Property GraphYAxisUnitDisplayPrefix() As enumUnitPrefix
         Get
@@ -200,7 +200,7 @@ Partial Public Class controlGraph
         End Set
     End Property
 
-    <System.ComponentModel.Category("_04 Y-Axis")> _
+    <System.ComponentModel.Category(PROPERTYGROUP_YAXIS)> _
      <System.ComponentModel.Description("y-axis unit postfix")> _
      Public Property GraphYAxisUnitPostfix As String
         Get
@@ -212,7 +212,7 @@ Partial Public Class controlGraph
     End Property
 
 
-    <System.ComponentModel.Category("_04 Y-Axis")> _
+    <System.ComponentModel.Category(PROPERTYGROUP_YAXIS)> _
        <System.ComponentModel.Description("factor applied to all datapoints, useful for converting between two relative unit types (eg Bq and Cu)")> _
     Public Property GraphYAxisUnitFactor() As Double
         Get
@@ -224,7 +224,7 @@ Partial Public Class controlGraph
     End Property
 
 
-    <System.ComponentModel.Category("_04 Y-Axis")> _
+    <System.ComponentModel.Category(PROPERTYGROUP_YAXIS)> _
      <System.ComponentModel.Description("offset applied to all datapoints")> _
     Public Property GraphYAxisUnitOffset() As Double
         Get
@@ -236,7 +236,7 @@ Partial Public Class controlGraph
     End Property
 
 
-    <System.ComponentModel.Category("_04 Y-Axis")> _
+    <System.ComponentModel.Category(PROPERTYGROUP_YAXIS)> _
      <System.ComponentModel.Description("show origin on yaxis?")> _
  Public Property GraphYAxisShowOrigin As Boolean
         Get
@@ -248,7 +248,7 @@ Partial Public Class controlGraph
     End Property
 
 
-    <System.ComponentModel.Category("_04 Y-Axis")> _
+    <System.ComponentModel.Category(PROPERTYGROUP_YAXIS)> _
      <System.ComponentModel.Description("autorange yaxis? NOTE: overridden by passband setting")> _
  Public Property GraphYAxisAutorange As Boolean
         Get
@@ -260,7 +260,7 @@ Partial Public Class controlGraph
     End Property
 
 
-    <System.ComponentModel.Category("_04 Y-Axis")> _
+    <System.ComponentModel.Category(PROPERTYGROUP_YAXIS)> _
       <System.ComponentModel.Description("yaxis gutter space specified as percentage of graph visible area. used in passband and normal display modes. lower gutter disabled in log scale mode")> _
 Public Property GraphYAxisGutter As Double
         Get
@@ -278,7 +278,7 @@ Public Property GraphYAxisGutter As Double
     End Property
 
 
-    <System.ComponentModel.Category("_04 Y-Axis")> _
+    <System.ComponentModel.Category(PROPERTYGROUP_YAXIS)> _
         <System.ComponentModel.Description("make y-axis log scale?")> _
   Public Property GraphYAxisLogScale As Boolean
         Get
@@ -291,7 +291,7 @@ Public Property GraphYAxisGutter As Double
     End Property
 
 
-    <System.ComponentModel.Category("_04 Y-Axis")> _
+    <System.ComponentModel.Category(PROPERTYGROUP_YAXIS)> _
      <System.ComponentModel.Description("set yaxis autoscale graphheight min pixels")> _
     Public Property GraphYAxisAutoScaleGraphHeightMin As Integer
         Get
@@ -312,7 +312,7 @@ Public Property GraphYAxisGutter As Double
     End Property
 
 
-    <System.ComponentModel.Category("_04 Y-Axis")> _
+    <System.ComponentModel.Category(PROPERTYGROUP_YAXIS)> _
      <System.ComponentModel.Description("set yaxis autoscale graphheight max pixels")> _
     Public Property GraphYAxisAutoScaleGraphHeightMax As Integer
         Get
@@ -333,7 +333,7 @@ Public Property GraphYAxisGutter As Double
     End Property
 
 
-    <System.ComponentModel.Category("_04 Y-Axis")> _
+    <System.ComponentModel.Category(PROPERTYGROUP_YAXIS)> _
          <System.ComponentModel.Description("set yaxis autoscale tickseed min")> _
          Public Property GraphYAxisAutoScaleTickSeedMin As Integer
         Get
@@ -353,7 +353,7 @@ Public Property GraphYAxisGutter As Double
 
     End Property
 
-    <System.ComponentModel.Category("_04 Y-Axis")> _
+    <System.ComponentModel.Category(PROPERTYGROUP_YAXIS)> _
          <System.ComponentModel.Description("set yaxis autoscale tickseed max")> _
          Public Property GraphYAxisAutoScaleTickSeedMax As Integer
         Get
@@ -374,7 +374,7 @@ Public Property GraphYAxisGutter As Double
     End Property
 
 
-    <ComponentModel.Category("_05 Passband")> _
+    <ComponentModel.Category(PROPERTYGROUP_PASSBAND)> _
      <System.ComponentModel.Description("auto range the y-axis to passband? (NB: This setting overrides any other y-axis autoranging)")> _
          Public Property GraphPassbandEnabled As Boolean
         Get
@@ -385,7 +385,7 @@ Public Property GraphYAxisGutter As Double
         End Set
     End Property
 
-    <System.ComponentModel.Category("_05 Passband")> _
+    <System.ComponentModel.Category(PROPERTYGROUP_PASSBAND)> _
     <System.ComponentModel.Description("minimum y-axis passband value")> _
     Public Property GraphPassbandMin As Double
         Get
@@ -396,7 +396,7 @@ Public Property GraphYAxisGutter As Double
         End Set
     End Property
 
-    <ComponentModel.Category("_05 Passband")> _
+    <ComponentModel.Category(PROPERTYGROUP_PASSBAND)> _
     <System.ComponentModel.Description("maximum y-axis passband value")> _
     Public Property GraphPassbandMax As Double
         Get
@@ -407,7 +407,7 @@ Public Property GraphYAxisGutter As Double
         End Set
     End Property
 
-    <ComponentModel.Category("_06 Colours")> _
+    <ComponentModel.Category(PROPERTYGROUP_COLOURS)> _
     <ComponentModel.Description("graph colour scheme")> _
     <ComponentModel.DefaultValue(enumGraphColourScheme.Metro_Flat)> _
    Public Property Colour_Scheme() As enumGraphColourScheme
@@ -425,7 +425,7 @@ Public Property GraphYAxisGutter As Double
         End Set
     End Property
 
-    <ComponentModel.Category("_06 Colours")> _
+    <ComponentModel.Category(PROPERTYGROUP_COLOURS)> _
   <ComponentModel.Description("graph surround colour")> _
   Public Property ColourControlBackColor As Color
         Get
@@ -442,7 +442,7 @@ Public Property GraphYAxisGutter As Double
         End Set
     End Property
 
-    <ComponentModel.Category("_06 Colours")> _
+    <ComponentModel.Category(PROPERTYGROUP_COLOURS)> _
   <ComponentModel.Description("plot area background")> _
       Public Property ColourPlotAreaBackColor As Color
         Get
@@ -456,7 +456,7 @@ Public Property GraphYAxisGutter As Double
         End Set
     End Property
 
-    <ComponentModel.Category("_06 Colours")> _
+    <ComponentModel.Category(PROPERTYGROUP_COLOURS)> _
   <ComponentModel.Description("pass band background")> _
          Public Property ColourPassZone As Color
         Get
@@ -468,7 +468,7 @@ Public Property GraphYAxisGutter As Double
         End Set
     End Property
 
-    <ComponentModel.Category("_06 Colours")> _
+    <ComponentModel.Category(PROPERTYGROUP_COLOURS)> _
  <ComponentModel.Description("axis title text colour")> _
      Public Property ColourTextAxisTitleForeColor() As Color
         Get
@@ -481,7 +481,7 @@ Public Property GraphYAxisGutter As Double
         End Set
     End Property
 
-    <ComponentModel.Category("_06 Colours")> _
+    <ComponentModel.Category(PROPERTYGROUP_COLOURS)> _
 <ComponentModel.Description("axis lines")> _
      Public Property ColourAxisLines() As Color
         Get
@@ -494,7 +494,7 @@ Public Property GraphYAxisGutter As Double
         End Set
     End Property
 
-    <ComponentModel.Category("_06 Colours")> _
+    <ComponentModel.Category(PROPERTYGROUP_COLOURS)> _
   <ComponentModel.Description("tick marks")> _
      Public Property ColourAxisTicks() As Color
         Get
@@ -507,7 +507,7 @@ Public Property GraphYAxisGutter As Double
         End Set
     End Property
 
-    <ComponentModel.Category("_06 Colours")> _
+    <ComponentModel.Category(PROPERTYGROUP_COLOURS)> _
      <ComponentModel.Description("ylabel line color. Note that default ylabel line style settings are used during control init")> _
   Public Property ColourYLabelLineColor() As Color
         Get
@@ -520,7 +520,7 @@ Public Property GraphYAxisGutter As Double
         End Set
     End Property
 
-    <ComponentModel.Category("_06 Colours")> _
+    <ComponentModel.Category(PROPERTYGROUP_COLOURS)> _
      <ComponentModel.Description("ylabel label text color. Note that default ylabel line style settings are used during control init")> _
      Public Property ColourYLabelLabelColor() As Color
         Get
@@ -534,7 +534,7 @@ Public Property GraphYAxisGutter As Double
     End Property
 
 
-    <ComponentModel.Category("_06 Colours")> _
+    <ComponentModel.Category(PROPERTYGROUP_COLOURS)> _
 <ComponentModel.Description("grid lines")> _
   Public Property ColourGridLines() As Color
         Get
@@ -547,7 +547,7 @@ Public Property GraphYAxisGutter As Double
         End Set
     End Property
 
-    <ComponentModel.Category("_06 Colours")> _
+    <ComponentModel.Category(PROPERTYGROUP_COLOURS)> _
  <ComponentModel.Description("axis label FG colour. applies to axislines, gridlines and ticks...")> _
  Public Property ColourTextAxisLabelForeColor As Color
         Get
@@ -564,7 +564,7 @@ Public Property GraphYAxisGutter As Double
         End Set
     End Property
 
-    <ComponentModel.Category("_06 Colours")> _
+    <ComponentModel.Category(PROPERTYGROUP_COLOURS)> _
     <ComponentModel.Description("graph title FG colour")> _
       Public Property ColourTextGraphTitleForeColor As Color
         Get
@@ -578,7 +578,7 @@ Public Property GraphYAxisGutter As Double
     End Property
 
 
-    <ComponentModel.Category("_06 Colours")> _
+    <ComponentModel.Category(PROPERTYGROUP_COLOURS)> _
     <ComponentModel.Description("graph legend FG colour")> _
     Public Property ColourTextGraphLegendForeColor As Color
         Get
@@ -591,7 +591,7 @@ Public Property GraphYAxisGutter As Double
         End Set
     End Property
 
-    <ComponentModel.Category("_06 Colours")> _
+    <ComponentModel.Category(PROPERTYGROUP_COLOURS)> _
  <ComponentModel.Description("graph label background")> _
  Public Property ColourTextGraphLabelBackground As Color
         Get
@@ -603,7 +603,7 @@ Public Property GraphYAxisGutter As Double
     End Property
 
 
-    <ComponentModel.Category("_06 Colours")> _
+    <ComponentModel.Category(PROPERTYGROUP_COLOURS)> _
    <ComponentModel.Description("graph label background alpha")> _
    Public Property ColourTextGraphLabelBackgroundAlpha As Byte
         Get
@@ -616,7 +616,7 @@ Public Property GraphYAxisGutter As Double
     End Property
 
 
-    <ComponentModel.Category("_06 Colours")> _
+    <ComponentModel.Category(PROPERTYGROUP_COLOURS)> _
   <ComponentModel.Description("yerrorbar line color")> _
       Public Property ColourYErrorBarLineColor() As Color
         Get

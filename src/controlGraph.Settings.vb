@@ -5,7 +5,7 @@ Partial Public Class controlGraph
 
 #Region "mini settings"
 
-    <DescriptionAttribute("graph title"), CategoryAttribute("_01 General")> Public Property GraphTitle() As String
+    <DescriptionAttribute("graph title"), CategoryAttribute(PROPERTYGROUP_GENERAL)> Public Property GraphTitle() As String
         Set(value As String)
             ' The write goes through the data collection's update method, while the getter reads
             ' the stored title field directly. Both paths must point at the same data if either
@@ -18,7 +18,7 @@ Partial Public Class controlGraph
     End Property
 
     'set if debug info is allowed
-    <CategoryAttribute("_01 General"), DescriptionAttribute("allow debug option?")>
+    <CategoryAttribute(PROPERTYGROUP_GENERAL), DescriptionAttribute("allow debug option?")>
     Public Property GraphDebugAllow() As Boolean
         Set(value As Boolean)
             ' Only the flag is stored; nothing in this setter refreshes the control.
@@ -33,7 +33,7 @@ Partial Public Class controlGraph
     ''' A property with no access modifier is Public in Visual Basic, so it shows in the designer
     ''' like the ones marked Public.
     ''' </summary>
-    <DescriptionAttribute("allow toolbar option?"), CategoryAttribute("_01 General")>
+    <DescriptionAttribute("allow toolbar option?"), CategoryAttribute(PROPERTYGROUP_GENERAL)>
     Property GraphToolbarAllow() As Boolean
         Set(value As Boolean)
             state_toolbar_allow = value
@@ -43,7 +43,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <DescriptionAttribute("show debug panel at start?"), CategoryAttribute("_01 General")> Property GraphDebugShow() As Boolean
+    <DescriptionAttribute("show debug panel at start?"), CategoryAttribute(PROPERTYGROUP_GENERAL)> Property GraphDebugShow() As Boolean
         Set(value As Boolean)
             state_debug_showpanelatstart = value
         End Set
@@ -52,7 +52,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <DescriptionAttribute("show toolbar at start?"), CategoryAttribute("_01 General")>
+    <DescriptionAttribute("show toolbar at start?"), CategoryAttribute(PROPERTYGROUP_GENERAL)>
     Property GraphShowToolbarAtStart() As Boolean
         Set(value As Boolean)
             state_graph_toolbar_showatstart = value
@@ -62,7 +62,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <DescriptionAttribute("show toolbar?"), CategoryAttribute("_01 General")>
+    <DescriptionAttribute("show toolbar?"), CategoryAttribute(PROPERTYGROUP_GENERAL)>
     Property GraphShowToolbar() As Boolean
         Set(value As Boolean)
             state_graph_toolbar_shown = value
@@ -75,7 +75,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <CategoryAttribute("_01 General"), DescriptionAttribute("force cleartype rendering for fonts? (NOTE: hits framerate when cursor moved)")> Property GraphRenderUsingCleartype() As Boolean
+    <CategoryAttribute(PROPERTYGROUP_GENERAL), DescriptionAttribute("force cleartype rendering for fonts? (NOTE: hits framerate when cursor moved)")> Property GraphRenderUsingCleartype() As Boolean
         Set(value As Boolean)
             state_graph_visuals.style_general_usecleartype = value
             ' The hint is picked from the stored flag. Turning ClearType off restores
@@ -91,7 +91,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <CategoryAttribute("_01 General"), DescriptionAttribute("show stats panel?")> Property GraphShowStatisticsPanel() As Boolean
+    <CategoryAttribute(PROPERTYGROUP_GENERAL), DescriptionAttribute("show stats panel?")> Property GraphShowStatisticsPanel() As Boolean
         Set(value As Boolean)
             ' Only the visual flag is stored; this setter triggers no redraw.
             state_graph_visuals.show_statistics = value
@@ -101,7 +101,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <DescriptionAttribute("enable frequency distribution analysis"), CategoryAttribute("_01 General")>
+    <DescriptionAttribute("enable frequency distribution analysis"), CategoryAttribute(PROPERTYGROUP_GENERAL)>
     Property GraphEnableFDistAnalysis() As Boolean
         Set(value As Boolean)
             state_graph_fdist_enabled = value
@@ -111,7 +111,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <CategoryAttribute("_01 General"), DescriptionAttribute("show user labels?")> Property GraphShowUserLabels() As Boolean
+    <CategoryAttribute(PROPERTYGROUP_GENERAL), DescriptionAttribute("show user labels?")> Property GraphShowUserLabels() As Boolean
         Set(value As Boolean)
             state_graph_visuals.show_userlabels = value
         End Set
@@ -120,7 +120,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <CategoryAttribute("_01 General"), DescriptionAttribute("show info panel?")>
+    <CategoryAttribute(PROPERTYGROUP_GENERAL), DescriptionAttribute("show info panel?")>
     Property GraphShowInfoPanel() As Boolean
         Set(value As Boolean)
             ' This flag is kept in the data collection's render info, not in the visual settings
@@ -132,7 +132,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <CategoryAttribute("_01 General"), DescriptionAttribute("autohide legend?")> Property GraphLegendAutohide() As Boolean
+    <CategoryAttribute(PROPERTYGROUP_GENERAL), DescriptionAttribute("autohide legend?")> Property GraphLegendAutohide() As Boolean
         Set(value As Boolean)
             ' Like the info panel flag, this lives in the data collection's render info.
             state_data_collection.state_dsc_ds.state_ri.legend_autohide = value
@@ -142,7 +142,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <CategoryAttribute("_01 General"), DescriptionAttribute("graph margin: top")> Property GraphDimentionMarginTop() As Integer
+    <CategoryAttribute(PROPERTYGROUP_GENERAL), DescriptionAttribute("graph margin: top")> Property GraphDimentionMarginTop() As Integer
         Set(value As Integer)
             ' A negative value is the reset signal: it puts all four margins back to their
             ' defaults, not just this one. This setter writes its own field directly and the other
@@ -163,7 +163,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <DescriptionAttribute("graph margin: bottom"), CategoryAttribute("_01 General")> Property GraphDimentionMarginBottom() As Integer
+    <DescriptionAttribute("graph margin: bottom"), CategoryAttribute(PROPERTYGROUP_GENERAL)> Property GraphDimentionMarginBottom() As Integer
         Set(value As Integer)
             ' Same rule as the top margin: any negative value resets all four margins, with this
             ' field written directly and the rest through their properties.
@@ -182,7 +182,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <CategoryAttribute("_01 General"), DescriptionAttribute("graph margin: left")> Property GraphDimentionMarginLeft() As Integer
+    <CategoryAttribute(PROPERTYGROUP_GENERAL), DescriptionAttribute("graph margin: left")> Property GraphDimentionMarginLeft() As Integer
         Set(value As Integer)
             ' Same rule as the top margin: any negative value resets all four margins, with this
             ' field written directly and the rest through their properties.
@@ -201,7 +201,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <DescriptionAttribute("graph margin: right"), CategoryAttribute("_01 General")> Property GraphDimentionMarginRight() As Integer
+    <DescriptionAttribute("graph margin: right"), CategoryAttribute(PROPERTYGROUP_GENERAL)> Property GraphDimentionMarginRight() As Integer
         Set(value As Integer)
             ' Same rule as the top margin: any negative value resets all four margins, with this
             ' field written directly and the rest through their properties.
@@ -225,7 +225,7 @@ Partial Public Class controlGraph
     ''' generated code and shows it as unmodified, so if the real initial value changes, this
     ''' attribute must change with it.
     ''' </summary>
-    <DescriptionAttribute("data series default: graph type"), System.ComponentModel.DefaultValue(0), CategoryAttribute("_02 Data Series")>
+    <DescriptionAttribute("data series default: graph type"), System.ComponentModel.DefaultValue(0), CategoryAttribute(PROPERTYGROUP_DATASERIES)>
     Public Property DataSeries_Type() As enumGraphType
         Set(value As enumGraphType)
             state_graph_visuals.series_defaultvisualsettings.series_graphtype = value
@@ -235,7 +235,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <CategoryAttribute("_02 Data Series"), DescriptionAttribute("data series default: line format")>
+    <CategoryAttribute(PROPERTYGROUP_DATASERIES), DescriptionAttribute("data series default: line format")>
     Public Property DataSeries_LineFormat() As enumGraphLineFormat
         Set(value As enumGraphLineFormat)
             state_graph_visuals.series_defaultvisualsettings.series_linevisualsettings.line_format = value
@@ -245,7 +245,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <DescriptionAttribute("data series default: line style"), CategoryAttribute("_02 Data Series")> Public Property DataSeries_LineStyle() As enumGraphLineStyle
+    <DescriptionAttribute("data series default: line style"), CategoryAttribute(PROPERTYGROUP_DATASERIES)> Public Property DataSeries_LineStyle() As enumGraphLineStyle
         Set(value As enumGraphLineStyle)
             state_graph_visuals.series_defaultvisualsettings.series_linevisualsettings.line_style = value
         End Set
@@ -254,7 +254,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <CategoryAttribute("_02 Data Series"), DescriptionAttribute("data series default: datapoint marker style")> Public Property DataSeries_LineMarkerType() As enumGraphMarkerType
+    <CategoryAttribute(PROPERTYGROUP_DATASERIES), DescriptionAttribute("data series default: datapoint marker style")> Public Property DataSeries_LineMarkerType() As enumGraphMarkerType
         Set(value As enumGraphMarkerType)
             state_graph_visuals.series_defaultvisualsettings.series_linevisualsettings.line_markertype = value
         End Set
@@ -263,7 +263,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <CategoryAttribute("_02 Data Series"), DescriptionAttribute("data series default: line graph marker size")> Property DataSeries_LineMarkerSize() As Integer
+    <CategoryAttribute(PROPERTYGROUP_DATASERIES), DescriptionAttribute("data series default: line graph marker size")> Property DataSeries_LineMarkerSize() As Integer
         Set(value As Integer)
             ' Out-of-range marker sizes are replaced by 2 rather than clamped. For example, 0
             ' becomes 2.
@@ -278,7 +278,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <CategoryAttribute("_02 Data Series"), DescriptionAttribute("data series default: line graph line width")> Property DataSeries_LineWidth() As Single
+    <CategoryAttribute(PROPERTYGROUP_DATASERIES), DescriptionAttribute("data series default: line graph line width")> Property DataSeries_LineWidth() As Single
         Set(value As Single)
             ' Widths outside 0.1 to 10 inclusive are replaced by 2 rather than clamped. For
             ' example, 12 becomes 2, not 10. A NaN fails both comparisons and is stored unchanged.
@@ -293,7 +293,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <CategoryAttribute("_02 Data Series"), DescriptionAttribute("data series default: dataseries colour")> Public Property DataSeries_Colour() As Color
+    <CategoryAttribute(PROPERTYGROUP_DATASERIES), DescriptionAttribute("data series default: dataseries colour")> Public Property DataSeries_Colour() As Color
         Set(value As Color)
             ' Setting any of the series colours switches the scheme to Custom, so it no longer
             ' follows a preset scheme.
@@ -320,7 +320,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <DescriptionAttribute("data series default: bar fringe colour. 'fringe' refers to the band at the top of a bar denoting min/max for compressed bars. NB: set this to bar color to disable fringe display"), CategoryAttribute("_02 Data Series")> Public Property DataSeries_ColourBarFringe() As Color
+    <DescriptionAttribute("data series default: bar fringe colour. 'fringe' refers to the band at the top of a bar denoting min/max for compressed bars. NB: set this to bar color to disable fringe display"), CategoryAttribute(PROPERTYGROUP_DATASERIES)> Public Property DataSeries_ColourBarFringe() As Color
         Set(value As Color)
             state_graph_visuals.colour_graph_scheme = enumGraphColourScheme.Custom
             state_graph_visuals.series_defaultvisualsettings.series_color.state_c2 = value
@@ -330,7 +330,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <CategoryAttribute("_02 Data Series"), DescriptionAttribute("data series default: bar edge trim. NB: set this to bar color to display trim display")> Public Property DataSeries_ColourBarEdgeTrim() As Color
+    <CategoryAttribute(PROPERTYGROUP_DATASERIES), DescriptionAttribute("data series default: bar edge trim. NB: set this to bar color to display trim display")> Public Property DataSeries_ColourBarEdgeTrim() As Color
         Set(value As Color)
             state_graph_visuals.colour_graph_scheme = enumGraphColourScheme.Custom
             state_graph_visuals.series_defaultvisualsettings.series_color.state_c3 = value
@@ -340,7 +340,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <DescriptionAttribute("data series default: data label colour"), CategoryAttribute("_02 Data Series")> Public Property DataSeries_ColourDataLabel() As Color
+    <DescriptionAttribute("data series default: data label colour"), CategoryAttribute(PROPERTYGROUP_DATASERIES)> Public Property DataSeries_ColourDataLabel() As Color
         Set(value As Color)
             state_graph_visuals.colour_graph_scheme = enumGraphColourScheme.Custom
             state_graph_visuals.series_defaultvisualsettings.series_linevisualsettings.colour_label = value
@@ -350,7 +350,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <DescriptionAttribute("data series default: yaxis error bars?"), CategoryAttribute("_02 Data Series")> Public Property DataSeries_YAxisErrorBars() As Boolean
+    <DescriptionAttribute("data series default: yaxis error bars?"), CategoryAttribute(PROPERTYGROUP_DATASERIES)> Public Property DataSeries_YAxisErrorBars() As Boolean
         Set(value As Boolean)
             state_graph_visuals.series_defaultvisualsettings.series_errorbars_show = value
         End Set
@@ -359,7 +359,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <CategoryAttribute("_02 Data Series"), DescriptionAttribute("data series default: yaxis error bar percentage (%)")> Public Property DataSeries_YAxisErrorBarPC() As Double
+    <CategoryAttribute(PROPERTYGROUP_DATASERIES), DescriptionAttribute("data series default: yaxis error bar percentage (%)")> Public Property DataSeries_YAxisErrorBarPC() As Double
         Set(value As Double)
             ' Out-of-range percentages fall back to 0, not to the nearer bound. For example, -5
             ' becomes 0. The upper bound is the same constant the x-axis gutter uses. A NaN fails
@@ -374,7 +374,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <CategoryAttribute("_03 X-Axis"), DescriptionAttribute("x-axis title")> Public Property GraphXAxisTitle() As String
+    <CategoryAttribute(PROPERTYGROUP_XAXIS), DescriptionAttribute("x-axis title")> Public Property GraphXAxisTitle() As String
         Set(value As String)
             ' As with the title, writes go through the collection's update method and reads come
             ' straight from the x-axis render info. The same split holds for every x-axis unit,
@@ -386,7 +386,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <CategoryAttribute("_03 X-Axis"), DescriptionAttribute("x-axis unit base prefix")>
+    <CategoryAttribute(PROPERTYGROUP_XAXIS), DescriptionAttribute("x-axis unit base prefix")>
     Public Property GraphXAxisUnitBasePrefix() As enumUnitPrefix
         Set(value As enumUnitPrefix)
             state_data_collection.DSCFD_UpdateXAxisBaseUnits(value)
@@ -396,7 +396,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <DescriptionAttribute("x-axis min scaled unit"), CategoryAttribute("_03 X-Axis")> Public Property GraphXAxisUnitScaleMin() As enumUnitPrefix
+    <DescriptionAttribute("x-axis min scaled unit"), CategoryAttribute(PROPERTYGROUP_XAXIS)> Public Property GraphXAxisUnitScaleMin() As enumUnitPrefix
         Set(value As enumUnitPrefix)
             state_data_collection.DSCFD_UpdateXAxisScaledUnitsMin(value)
         End Set
@@ -405,7 +405,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <DescriptionAttribute("x-axis max scaled unit"), CategoryAttribute("_03 X-Axis")> Public Property GraphXAxisUnitScaleMax() As enumUnitPrefix
+    <DescriptionAttribute("x-axis max scaled unit"), CategoryAttribute(PROPERTYGROUP_XAXIS)> Public Property GraphXAxisUnitScaleMax() As enumUnitPrefix
         Set(value As enumUnitPrefix)
             state_data_collection.DSCFD_UpdateXAxisScaledUnitsMax(value)
         End Set
@@ -414,7 +414,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <CategoryAttribute("_03 X-Axis"), DescriptionAttribute("x-axis preferred display unit")> Public Property GraphXAxisUnitDisplayPrefix() As enumUnitPrefix
+    <CategoryAttribute(PROPERTYGROUP_XAXIS), DescriptionAttribute("x-axis preferred display unit")> Public Property GraphXAxisUnitDisplayPrefix() As enumUnitPrefix
         Set(value As enumUnitPrefix)
             state_data_collection.DSCFD_UpdateXAxisPreferredUnits(value)
         End Set
@@ -423,7 +423,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <DescriptionAttribute("x-axis unit postfix"), CategoryAttribute("_03 X-Axis")> Public Property GraphXAxisUnitPostfix() As String
+    <DescriptionAttribute("x-axis unit postfix"), CategoryAttribute(PROPERTYGROUP_XAXIS)> Public Property GraphXAxisUnitPostfix() As String
         Set(value As String)
             state_data_collection.DSCFD_UpdateXAxisUnitPostfix(value)
         End Set
@@ -432,7 +432,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <System.ComponentModel.Description("factor applied to all datapoints, useful for converting between two relative unit types (eg Bq and Cu)"), CategoryAttribute("_03 X-Axis")> Public Property GraphXAxisUnitFactor() As Double
+    <System.ComponentModel.Description("factor applied to all datapoints, useful for converting between two relative unit types (eg Bq and Cu)"), CategoryAttribute(PROPERTYGROUP_XAXIS)> Public Property GraphXAxisUnitFactor() As Double
         Set(value As Double)
             ' The factor applies to every datapoint on the x-axis. A factor of 0 is passed through
             ' as given, since this setter does no range checking.
@@ -443,7 +443,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <CategoryAttribute("_03 X-Axis"), DescriptionAttribute("offset applied to all datapoints")> Public Property GraphXAxisUnitOffset() As Double
+    <CategoryAttribute(PROPERTYGROUP_XAXIS), DescriptionAttribute("offset applied to all datapoints")> Public Property GraphXAxisUnitOffset() As Double
         Set(value As Double)
             ' The offset is passed through unchecked. Like the factor, it applies to every
             ' datapoint.
@@ -454,7 +454,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <DescriptionAttribute("show origin on xaxis?"), CategoryAttribute("_03 X-Axis")> Public Property GraphXAxisShowOrigin() As Boolean
+    <DescriptionAttribute("show origin on xaxis?"), CategoryAttribute(PROPERTYGROUP_XAXIS)> Public Property GraphXAxisShowOrigin() As Boolean
         Set(value As Boolean)
             ' Only the stored flag is changed; the axis range is not recomputed here.
             state_graph_visuals.axis_settings.xaxis_settings.autorange_origin = value
@@ -464,7 +464,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <CategoryAttribute("_03 X-Axis"), DescriptionAttribute("aged colors for xaxis databars?")> Public Property GraphXAxisAgedColours() As Boolean
+    <CategoryAttribute(PROPERTYGROUP_XAXIS), DescriptionAttribute("aged colors for xaxis databars?")> Public Property GraphXAxisAgedColours() As Boolean
         Set(value As Boolean)
             state_graph_visuals.axis_settings.xaxis_settings.agedcolors = value
         End Set
@@ -473,7 +473,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <DescriptionAttribute("autorange xaxis? NOTE: overridden by passband setting"), CategoryAttribute("_03 X-Axis")> Public Property GraphXAxisAutorange() As Boolean
+    <DescriptionAttribute("autorange xaxis? NOTE: overridden by passband setting"), CategoryAttribute(PROPERTYGROUP_XAXIS)> Public Property GraphXAxisAutorange() As Boolean
         Set(value As Boolean)
             state_graph_visuals.axis_settings.xaxis_settings.autorange_minmax = value
         End Set
@@ -482,7 +482,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <CategoryAttribute("_03 X-Axis"), DescriptionAttribute("xaxis gutter space specified as percentage of graph visible area. used in passband and normal display modes. lower gutter disabled in log scale mode")> Public Property GraphXAxisGutter() As Double
+    <CategoryAttribute(PROPERTYGROUP_XAXIS), DescriptionAttribute("xaxis gutter space specified as percentage of graph visible area. used in passband and normal display modes. lower gutter disabled in log scale mode")> Public Property GraphXAxisGutter() As Double
         Set(value As Double)
             ' Out-of-range values fall back to 10, not to the nearer bound. For example, -1
             ' becomes 10. Because the test is written as an inclusive range check, a NaN also
@@ -498,7 +498,7 @@ Partial Public Class controlGraph
         End Get
     End Property
 
-    <DescriptionAttribute("make x-axis log scale?"), CategoryAttribute("_03 X-Axis")> Public Property GraphXAxisLogScale() As Boolean
+    <DescriptionAttribute("make x-axis log scale?"), CategoryAttribute(PROPERTYGROUP_XAXIS)> Public Property GraphXAxisLogScale() As Boolean
         Set(value As Boolean)
             ' Only the stored flag changes here. Per the gutter description, log scale mode
             ' disables the lower gutter.
