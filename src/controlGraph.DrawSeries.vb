@@ -462,7 +462,7 @@ Partial Public Class controlGraph
 
         ' Draw data points:
         g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias ' for curves
-        Dim sp, sp_last, sp_error, sp_errbar1, sp_errbar2 As Point
+        Dim sp, sp_last, sp_errbar1, sp_errbar2 As Point
         Dim dp As classDataPoint
         Dim vp As PointD
 
@@ -581,7 +581,6 @@ Partial Public Class controlGraph
         Dim sp As Point
         Dim vp As PointD
         Dim _yzero As Integer
-        Dim _valuetop As Integer
         Dim _xminmax_oldtrailingedge As New structMinMaxInteger
         For Each dp In ds.state_arraylist_dp
             datestamp = dp.DP_GetDatestamp(dsc.state_ri.ri_yaxis.v_dimention)
@@ -665,7 +664,7 @@ Partial Public Class controlGraph
 
         Dim _yzero As Integer = Me.gdrawGraph2D_vYTosY(0, dsc.state_ri.ri_yaxis.v_minmax, dsc.state_ri.ri_yaxis.s_pixelsize)
 
-        Dim sp, sp_error, sp_errbar1, sp_errbar2, sp_label As Point
+        Dim sp, sp_label As Point
         Dim vp As PointD
 
         For Each dp In ds.state_arraylist_dp
