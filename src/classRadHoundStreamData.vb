@@ -838,7 +838,7 @@ Public Class classRadHoundStreamData
         rh_flags_alarm = Byte.Parse(record(offset + FIELDINDEX_FLAGS_ALARM))
 
         ' ring buffers
-        For i = 0 To 4
+        For i = 0 To RINGBUFFER_COUNT - 1
             ' Buffer groups sit five columns apart starting at FIELDINDEX_GC_NEW, in RINGBUFFER
             ' order. Example: i = 3 (battery) reads value_new from column 18 + 15 = 33, which is
             ' FIELDINDEX_BAT_NEW.
@@ -1178,7 +1178,7 @@ Public Class classRadHoundStreamData
                     rh_flags_alarm = strGrabHexUInt08(s, addr)
                     rh_cfg_crc16 = strGrabHexUInt16(s, addr)
 
-                    For i = 0 To 4
+                    For i = 0 To RINGBUFFER_COUNT - 1
                         rh_buffers(i).value_new = strGrabIEEESingle(s, addr)
                         rh_buffers(i).value_mean = strGrabIEEESingle(s, addr)
                         rh_buffers(i).ring_n = strGrabHexUInt08(s, addr)

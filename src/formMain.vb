@@ -253,7 +253,7 @@ Public Class formMain
         'update the radhound status
         If state_isStreaming Then
             statusStreamInfo.ForeColor = Color.Green
-            statusStreamInfo.Text = " UID=" + CStr(CUInt(state_latchedpacket.UID)) + " (Firmware v" + state_latchedpacket.FirmwareVersion + ")"
+            statusStreamInfo.Text = " UID=" + CStr(state_latchedpacket.UID) + " (Firmware v" + state_latchedpacket.FirmwareVersion + ")"
         Else
             statusStreamInfo.ForeColor = Color.Red
             statusStreamInfo.Text = "No Input"
@@ -343,7 +343,7 @@ Public Class formMain
                 ' value_mean is scaled by one million to uSv/h, and the unit steps up by
                 ' thousands. For example, 0.0000025 gives 2.5, shown as "2.50 uSv/h", and 0.0042
                 ' gives 4200, shown as "4.20 mSv/h".
-                dr = state_latchedpacket.rh_buffers(0).value_mean * 1000000.0   'convert uSv/h
+                dr = state_latchedpacket.rh_buffers(classRadHoundStreamData.RINGBUFFER_GROSS).value_mean * 1000000.0   'convert uSv/h
                 If dr >= 1000000 Then
                     dr = dr / 1000000
                     ds = "Sv/h"
@@ -357,7 +357,7 @@ Public Class formMain
         End Select
 
         ' Any other unit leaves the previous postfix, which is "CPS" from the designer at start.
-        Select Case state_latchedpacket.rh_buffers(0).value_units
+        Select Case state_latchedpacket.rh_buffers(classRadHoundStreamData.RINGBUFFER_GROSS).value_units
             Case classRadHoundStreamData.enumRHUnits.CPS
                 graphActivity.GraphYAxisUnitPostfix = "CPS"
             Case classRadHoundStreamData.enumRHUnits.CPM
@@ -366,18 +366,18 @@ Public Class formMain
                 graphActivity.GraphYAxisUnitPostfix = "Sv/h"
         End Select
 
-        graphActivity.gdataAppendNewValue(0, state_latchedpacket.rh_buffers(0).value_mean, state_latchedpacket.packet_datestamp, "hello")
-        graphActivity.gdataAppendNewValue(1, state_latchedpacket.rh_buffers(1).value_mean, state_latchedpacket.packet_datestamp, "hello")
-        graphActivity.gdataAppendNewValue(2, state_latchedpacket.rh_buffers(2).value_mean, state_latchedpacket.packet_datestamp, "hello")
+        graphActivity.gdataAppendNewValue(0, state_latchedpacket.rh_buffers(classRadHoundStreamData.RINGBUFFER_GROSS).value_mean, state_latchedpacket.packet_datestamp, "hello")
+        graphActivity.gdataAppendNewValue(1, state_latchedpacket.rh_buffers(classRadHoundStreamData.RINGBUFFER_ALPHA).value_mean, state_latchedpacket.packet_datestamp, "hello")
+        graphActivity.gdataAppendNewValue(2, state_latchedpacket.rh_buffers(classRadHoundStreamData.RINGBUFFER_WINDOW).value_mean, state_latchedpacket.packet_datestamp, "hello")
 
-        graphActivity.gdataAppendNewValue(3, state_latchedpacket.rh_buffers(0).value_new, state_latchedpacket.packet_datestamp, "hello")
-        graphActivity.gdataAppendNewValue(4, state_latchedpacket.rh_buffers(1).value_new, state_latchedpacket.packet_datestamp, "hello")
-        graphActivity.gdataAppendNewValue(5, state_latchedpacket.rh_buffers(2).value_new, state_latchedpacket.packet_datestamp, "hello")
+        graphActivity.gdataAppendNewValue(3, state_latchedpacket.rh_buffers(classRadHoundStreamData.RINGBUFFER_GROSS).value_new, state_latchedpacket.packet_datestamp, "hello")
+        graphActivity.gdataAppendNewValue(4, state_latchedpacket.rh_buffers(classRadHoundStreamData.RINGBUFFER_ALPHA).value_new, state_latchedpacket.packet_datestamp, "hello")
+        graphActivity.gdataAppendNewValue(5, state_latchedpacket.rh_buffers(classRadHoundStreamData.RINGBUFFER_WINDOW).value_new, state_latchedpacket.packet_datestamp, "hello")
 
         '-------------------------------------------------------------------------------
         'Battery
-        graphBattery.gdataAppendNewValue(0, state_latchedpacket.rh_buffers(3).value_mean, state_latchedpacket.packet_datestamp, "hello")
-        graphBattery.gdataAppendNewValue(1, state_latchedpacket.rh_buffers(3).value_new, state_latchedpacket.packet_datestamp, "hello")
+        graphBattery.gdataAppendNewValue(0, state_latchedpacket.rh_buffers(classRadHoundStreamData.RINGBUFFER_BAT).value_mean, state_latchedpacket.packet_datestamp, "hello")
+        graphBattery.gdataAppendNewValue(1, state_latchedpacket.rh_buffers(classRadHoundStreamData.RINGBUFFER_BAT).value_new, state_latchedpacket.packet_datestamp, "hello")
 
         'update passband
         Select Case state_latchedpacket.rh_bat_profile
@@ -392,8 +392,8 @@ Public Class formMain
 
         '-------------------------------------------------------------------------------
         'High Voltage
-        graphHV.gdataAppendNewValue(0, state_latchedpacket.rh_buffers(4).value_mean, state_latchedpacket.packet_datestamp, "hello")
-        graphHV.gdataAppendNewValue(1, state_latchedpacket.rh_buffers(4).value_new, state_latchedpacket.packet_datestamp, "hello")
+        graphHV.gdataAppendNewValue(0, state_latchedpacket.rh_buffers(classRadHoundStreamData.RINGBUFFER_HVT).value_mean, state_latchedpacket.packet_datestamp, "hello")
+        graphHV.gdataAppendNewValue(1, state_latchedpacket.rh_buffers(classRadHoundStreamData.RINGBUFFER_HVT).value_new, state_latchedpacket.packet_datestamp, "hello")
 
         ' The band is expected plus or minus tolerance. For example, expected 3000 and tolerance
         ' 200 give 2800 to 3200. Both are converted to Double first, so a tolerance above the
