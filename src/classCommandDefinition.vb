@@ -128,9 +128,7 @@ Public Class classCommandDefinition
     ''' Shows the next attempt as one-based: after two failures, "(3 of 5)".
     ''' </summary>
     Public Function AttemptMessage() As String
-        Dim scratch As String
-        scratch = "(" + CStr(state_attempt + 1) + " of " + CStr(state_attempts) + ")"
-        Return scratch
+        Return "(" + CStr(state_attempt + 1) + " of " + CStr(state_attempts) + ")"
     End Function
 
     ''' <summary>

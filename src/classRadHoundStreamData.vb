@@ -784,16 +784,10 @@ Public Class classRadHoundStreamData
 
     ' deliver csv headers
     Public Function csvHeaderVerbose() As String
-        Dim s As String = ""
-
-        s &= csvLibHeaderVerbose("stream packet", field_names, field_descriptions, FIELDINDEX_COUNT)
-        Return s
+        Return csvLibHeaderVerbose("stream packet", field_names, field_descriptions, FIELDINDEX_COUNT)
     End Function
     Public Function csvHeaderColumns() As String
-        Dim s As String = ""
-
-        s &= csvLibHeaderColumns(field_names, FIELDINDEX_COUNT)
-        Return s
+        Return csvLibHeaderColumns(field_names, FIELDINDEX_COUNT)
     End Function
 
 
@@ -1038,8 +1032,7 @@ Public Class classRadHoundStreamData
         ' Substring throws if fewer than length characters remain at offset, and offset is then
         ' not advanced. Callers rely on offset moving past the chunk so the next read starts right
         ' after it.
-        Dim chunk As String = ""
-        chunk = s.Substring(offset, length)
+        Dim chunk As String = s.Substring(offset, length)
         offset += length
         Return chunk
     End Function
@@ -1049,26 +1042,22 @@ Public Class classRadHoundStreamData
         Dim chunk As String = strGrabChunk(s, offset, 1)
         ' One hex character gives 0 to 15. AllowHexSpecifier takes hex digits in either case but
         ' no "0x" prefix; anything else throws FormatException.
-        strGrabHexUInt04 = Byte.Parse(chunk, Globalization.NumberStyles.AllowHexSpecifier, Globalization.CultureInfo.CurrentCulture)
-        Return strGrabHexUInt04
+        Return Byte.Parse(chunk, Globalization.NumberStyles.AllowHexSpecifier, Globalization.CultureInfo.CurrentCulture)
     End Function
     ' reads a hex value (one “byte”, 8 bits)
     Private Function strGrabHexUInt08(ByVal s As String, ByRef offset As Integer) As Byte
         Dim chunk As String = strGrabChunk(s, offset, 2)
-        strGrabHexUInt08 = Byte.Parse(chunk, Globalization.NumberStyles.AllowHexSpecifier, Globalization.CultureInfo.CurrentCulture)
-        Return strGrabHexUInt08
+        Return Byte.Parse(chunk, Globalization.NumberStyles.AllowHexSpecifier, Globalization.CultureInfo.CurrentCulture)
     End Function
     ' reads a hex value (one “word”, 16 bits)
     Private Function strGrabHexUInt16(ByVal s As String, ByRef offset As Integer) As UInt16
         Dim chunk As String = strGrabChunk(s, offset, 4)
-        strGrabHexUInt16 = UInt16.Parse(chunk, Globalization.NumberStyles.AllowHexSpecifier, Globalization.CultureInfo.CurrentCulture)
-        Return strGrabHexUInt16
+        Return UInt16.Parse(chunk, Globalization.NumberStyles.AllowHexSpecifier, Globalization.CultureInfo.CurrentCulture)
     End Function
     ' reads a hex value (one “double word”, 32 bits)
     Private Function strGrabHexUInt32(ByVal s As String, ByRef offset As Integer) As UInt32
         Dim chunk As String = strGrabChunk(s, offset, 8)
-        strGrabHexUInt32 = UInt32.Parse(chunk, Globalization.NumberStyles.AllowHexSpecifier, Globalization.CultureInfo.CurrentCulture)
-        Return strGrabHexUInt32
+        Return UInt32.Parse(chunk, Globalization.NumberStyles.AllowHexSpecifier, Globalization.CultureInfo.CurrentCulture)
     End Function
 
     ' reads a hex value (one “IEEE single”, 32 bits aka single point float)
@@ -1084,8 +1073,7 @@ Public Class classRadHoundStreamData
         b(0) = Byte.Parse(sb.Substring(6, 2), Globalization.NumberStyles.AllowHexSpecifier)
 
         ' BitConverter uses host byte order, so the reversal above assumes a little-endian host.
-        strGrabIEEESingle = BitConverter.ToSingle(b, 0)
-        Return strGrabIEEESingle
+        Return BitConverter.ToSingle(b, 0)
     End Function
 
     ' expand a radhound stream packet string
