@@ -599,12 +599,10 @@ Public Class formMain
             End If
 
             If ok_to_connect Then
-                Dim result As Boolean
                 state_radhound.PortChange(port)
 
                 'attempt to open the connection.
-                result = state_radhound.PortOpen
-                If result Then
+                If state_radhound.PortOpen Then
                     'successfully connected
                     'temp fix for not receiving packets correctly first time.
                     state_radhound.PortClose()
@@ -663,14 +661,11 @@ Public Class formMain
     End Sub
 
     Private Sub datalogStart()
-        Dim f_result As DialogResult
-
         'try to start log if not already on
         If state_isConnected And Not state_isLogging Then
             ' The UID is padded to five digits, so 42 becomes "UID_00042".
             SaveFileDialog1.FileName = "Radhound " + Now.ToString("yyyyMMdd HHmm") + " UID_" + state_latchedpacket.rh_uid.ToString("00000") + ".csv"
-            f_result = SaveFileDialog1.ShowDialog
-            If f_result = Windows.Forms.DialogResult.OK Then
+            If SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
                 'create file with header line
                 state_datalog_filename = SaveFileDialog1.FileName
                 ' An existing file is kept, and later records are appended to it without a new
