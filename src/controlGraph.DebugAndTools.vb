@@ -419,7 +419,7 @@ Partial Public Class controlGraph
   End Sub
 
   Private Sub toolAbout()
-    MsgBox("Graphing.net v2.00.002" & _
+    MsgBox(AboutVersion & _
            ControlChars.NewLine & _
            "(c)2009 Sample Author", MsgBoxStyle.OkOnly)
   End Sub
