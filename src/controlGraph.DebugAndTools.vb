@@ -96,7 +96,7 @@ Partial Public Class controlGraph
 
     field_yaxis_mx_tbar.Minimum = 1
     field_yaxis_mx_tbar.Maximum = 1000000
-    field_yaxis_mx_tbar.SmallChange = default_margin_R
+    field_yaxis_mx_tbar.SmallChange = 10
     field_yaxis_mx_tbar.LargeChange = 100
     field_yaxis_c_tbar.Minimum = -1000000
     field_yaxis_c_tbar.Maximum = 1000000
@@ -525,7 +525,7 @@ Partial Public Class controlGraph
         visualsettings.series_defaultvisualsettings.series_linevisualsettings.line_style = enumGraphLineStyle.Solid
         visualsettings.series_defaultvisualsettings.series_linevisualsettings.line_width = 2
         visualsettings.colour_graph_surround_BK = Color.FromArgb(0, 40, 0)
-        visualsettings.colour_graph_plotarea_BK = Color.FromArgb(15, 64, default_margin_R)
+        visualsettings.colour_graph_plotarea_BK = Color.FromArgb(15, 64, 10)
         visualsettings.colour_graph_passband_BK = Color.FromArgb(25, 74, 20)
         visualsettings.graph_linestyle_gridline.colour_line = Color.FromArgb(26, 100, 16)
         visualsettings.graph_linestyle_axisline.colour_line = Color.FromArgb(46, 120, 36)
@@ -609,9 +609,9 @@ Partial Public Class controlGraph
       End Select
       Dim imageGraphics As Graphics = Graphics.FromImage(graphBitmap)
       ' Each stamp is anchored at the right edge (x = width with far alignment) and placed at y =
-      ' 0, default_margin_R and 20.
+      ' 0, 10 and 20.
       Me.gdrawGraphText(imageGraphics, New structTextObject(New Point(graphBitmap.Width, 0), Now.ToString(GRAPH_DATEFORMAT_DTZ), StringAlignment.Far, Color.Red, font_normal))
-      Me.gdrawGraphText(imageGraphics, New structTextObject(New Point(graphBitmap.Width, default_margin_R), AboutVersion, StringAlignment.Far, Color.LightGray, font_normal))
+      Me.gdrawGraphText(imageGraphics, New structTextObject(New Point(graphBitmap.Width, 10), AboutVersion, StringAlignment.Far, Color.LightGray, font_normal))
       Me.gdrawGraphText(imageGraphics, New structTextObject(New Point(graphBitmap.Width, 20), AboutCopyright, StringAlignment.Far, Color.LightGray, font_normal))
       imageGraphics.Dispose()
 

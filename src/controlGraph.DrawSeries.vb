@@ -611,8 +611,7 @@ Partial Public Class controlGraph
                         _yzero = gdrawGraph2D_vYTosY(0, dsc.state_ri.ri_yaxis.v_minmax, dsc.state_ri.s_graph_size.Height)
                     End If
 
-                    ' The TimeSpan is built from default_margin_R, so it is 10 seconds.
-                    age_pc = age_alldatestamps.Percentage(datestamps.Max, New TimeSpan(0, 0, default_margin_R))
+                    age_pc = age_alldatestamps.Percentage(datestamps.Max, New TimeSpan(0, 0, 10))
 
                     ' A gap of more than one pixel before the next column leaves this column's
                     ' right side exposed, so its trailing edge is drawn down to the bottom.
@@ -642,7 +641,7 @@ Partial Public Class controlGraph
             If _xminmax_last.Min - _xminmax_oldtrailingedge.Max > 1 Then
                 _yzero = gdrawGraph2D_vYTosY(0, dsc.state_ri.ri_yaxis.v_minmax, dsc.state_ri.s_graph_size.Height)
             End If
-            age_pc = age_alldatestamps.Percentage(datestamps.Max, New TimeSpan(0, 0, default_margin_R))
+            age_pc = age_alldatestamps.Percentage(datestamps.Max, New TimeSpan(0, 0, 10))
             gdrawGraph2D_ColumnMCA(g, dsc.state_ri.s_graph_offset, _xminmax_last, _yminmax_last, _yzero, dsc.state_ri.s_graph_size.Height, True, ds.state_visualsettings.series_color, age_pc, agedcolors)
         End If
 
@@ -670,7 +669,7 @@ Partial Public Class controlGraph
         For Each dp In ds.state_arraylist_dp
             datestamp = dp.DP_GetDatestamp(dsc.state_ri.ri_yaxis.v_dimention)
             datestamps.Init(datestamp)
-            age_pc = age_alldatestamps.Percentage(datestamps.Max, New TimeSpan(0, 0, default_margin_R))
+            age_pc = age_alldatestamps.Percentage(datestamps.Max, New TimeSpan(0, 0, 10))
 
             dp.DP_GetValueXY(vp, dsc.state_ri.ri_xaxis.v_dimention, dsc.state_ri.ri_yaxis.v_dimention)
 

@@ -267,7 +267,7 @@ Partial Public Class controlGraph
         Set(value As Integer)
             ' Out-of-range marker sizes are replaced by 2 rather than clamped. For example, 0
             ' becomes 2.
-            If value < 1 Or value > default_margin_R Then
+            If value < 1 Or value > 10 Then
                 value = 2
             End If
             state_graph_visuals.series_defaultvisualsettings.series_linevisualsettings.line_markersize = value
@@ -362,9 +362,8 @@ Partial Public Class controlGraph
     <CategoryAttribute(PROPERTYGROUP_DATASERIES), DescriptionAttribute("data series default: yaxis error bar percentage (%)")> Public Property DataSeries_YAxisErrorBarPC() As Double
         Set(value As Double)
             ' Out-of-range percentages fall back to 0, not to the nearer bound. For example, -5
-            ' becomes 0. The upper bound is the same constant the x-axis gutter uses. A NaN fails
-            ' both comparisons and is stored unchanged.
-            If value < 0 Or value > DEBUG_AR_GUTTER_MAX Then
+            ' becomes 0. A NaN fails both comparisons and is stored unchanged.
+            If value < 0 Or value > 100 Then
                 value = 0
             End If
             state_graph_visuals.series_defaultvisualsettings.series_errorbars_pc = value

@@ -537,7 +537,7 @@ Partial Class controlGraph
         'field_yaxis_c_reset
         '
         Me.field_yaxis_c_reset.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.field_yaxis_c_reset.Location = New System.Drawing.Point(250, default_margin_L)
+        Me.field_yaxis_c_reset.Location = New System.Drawing.Point(250, 50)
         Me.field_yaxis_c_reset.Name = "field_yaxis_c_reset"
         Me.field_yaxis_c_reset.Size = New System.Drawing.Size(47, 20)
         Me.field_yaxis_c_reset.TabIndex = 7
@@ -587,7 +587,7 @@ Partial Class controlGraph
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.field_yaxis_c_tbar.AutoSize = False
         Me.field_yaxis_c_tbar.BackColor = System.Drawing.SystemColors.ControlLightLight
-        Me.field_yaxis_c_tbar.Location = New System.Drawing.Point(132, default_margin_L)
+        Me.field_yaxis_c_tbar.Location = New System.Drawing.Point(132, 50)
         Me.field_yaxis_c_tbar.Name = "field_yaxis_c_tbar"
         Me.field_yaxis_c_tbar.Size = New System.Drawing.Size(112, 20)
         Me.field_yaxis_c_tbar.TabIndex = 6
@@ -607,7 +607,7 @@ Partial Class controlGraph
         '
         'field_yaxis_c_tbox
         '
-        Me.field_yaxis_c_tbox.Location = New System.Drawing.Point(56, default_margin_L)
+        Me.field_yaxis_c_tbox.Location = New System.Drawing.Point(56, 50)
         Me.field_yaxis_c_tbox.Name = "field_yaxis_c_tbox"
         Me.field_yaxis_c_tbox.Size = New System.Drawing.Size(70, 20)
         Me.field_yaxis_c_tbox.TabIndex = 5
@@ -1009,7 +1009,7 @@ Partial Class controlGraph
         '
         'TimerSimulation
         '
-        Me.TimerSimulation.Interval = default_margin_L
+        Me.TimerSimulation.Interval = 50
         '
         'controlGraph
         '
