@@ -124,7 +124,7 @@ Partial Public Class controlGraph
       ' rounds to the nearest integer, so 1.2346 gives 1235. The result must lie within the
       ' trackbar's Minimum..Maximum or the assignment throws, after valueptr and the textbox have
       ' already been updated.
-      tbar.Value = CInt(newvalue * 1000)
+      tbar.Value = CInt(newvalue * DEBUG_INTMATHMULT)
     End If
   End Sub
 
@@ -145,7 +145,7 @@ Partial Public Class controlGraph
   Private Sub debugTextTrackerTrackerChanged(ByRef valueptr As Double, ByVal tbox As TextBox, ByVal tbar As TrackBar)
     ' Dividing by 1000 undoes the trackbar's fixed-point scale, so position 2500 gives 2.5. The
     ' trackbar is passed as Nothing because it is the source of the change.
-    Me.debugTextTrackerUpdate(True, valueptr, CDbl(tbar.Value) / 1000, tbox, Nothing)
+    Me.debugTextTrackerUpdate(True, valueptr, tbar.Value / DEBUG_INTMATHMULT, tbox, Nothing)
   End Sub
 
   ''' <summary>"DEBUG" tab event: Copy Debug Text to clipboard on [Copy] button click</summary>
