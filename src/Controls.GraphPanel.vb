@@ -116,7 +116,7 @@ Partial Public Class controlGraph
     ''' <summary>
     ''' This handles Opening, so check states are refreshed just before the menu appears.
     ''' </summary>
-    Private Sub cm_click(ByVal sender As Object, ByVal e As System.EventArgs) Handles menu_context.Opening
+    Private Sub menu_context_Opening(ByVal sender As Object, ByVal e As System.EventArgs) Handles menu_context.Opening
         toolUpdateInterface()
     End Sub
     ''' <summary>
@@ -218,7 +218,7 @@ Partial Public Class controlGraph
     Private Sub tsDebugTextBoundaries_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsDebugTextBoundaries.Click
         toolDebugTextBoundariesToggle()
     End Sub
-    Private Sub tsDebugTestData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsDebugSimulation.Click
+    Private Sub tsDebugSimulation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsDebugSimulation.Click
         toolDebugSimulationToggle()
     End Sub
     Private Sub tsDebugDisable_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsDebugDisable.Click

@@ -183,11 +183,11 @@ Partial Public Class controlGraph
     Me.debugTextTrackerTrackerChanged(state_data_collection.state_dsc_ds.state_ri.ri_yaxis.v_offset, field_yaxis_c_tbox, field_yaxis_c_tbar)
   End Sub
   ''' <summary>"DEBUG" tab event: update text-tracker and redraw graph</summary>
-  Private Sub field_yaxis_mx_tbox_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles field_yaxis_mx_tbox.Leave
+  Private Sub field_yaxis_mx_tbox_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles field_yaxis_mx_tbox.Leave
     Me.debugTextTrackerTextChanged(state_data_collection.state_dsc_ds.state_ri.ri_yaxis.v_factor, field_yaxis_mx_tbox, field_yaxis_mx_tbar)
   End Sub
   ''' <summary>"DEBUG" tab event: update text-tracker and redraw graph</summary>
-  Private Sub field_yaxis_c_tbox_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles field_yaxis_c_tbox.Leave
+  Private Sub field_yaxis_c_tbox_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles field_yaxis_c_tbox.Leave
     Me.debugTextTrackerTextChanged(state_data_collection.state_dsc_ds.state_ri.ri_yaxis.v_offset, field_yaxis_c_tbox, field_yaxis_c_tbar)
   End Sub
   ''' <summary>
@@ -195,10 +195,10 @@ Partial Public Class controlGraph
   ''' TextChanged. Each keystroke that parses redraws the graph, and any write to the box from code
   ''' stores the rounded text back into gutter_pc.
   ''' </summary>
-  Private Sub field_yaxis_gutter_value_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles field_yaxis_gutter_tbox.TextChanged
+  Private Sub field_yaxis_gutter_tbox_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles field_yaxis_gutter_tbox.TextChanged
     Me.debugTextTrackerTextChanged(state_graph_visuals.axis_settings.yaxis_settings.gutter_pc, field_yaxis_gutter_tbox, field_yaxis_gutter_tbar)
   End Sub
-  Private Sub field_yaxis_gutter_trackbar_Scroll(ByVal sender As Object, ByVal e As EventArgs) Handles field_yaxis_gutter_tbar.Scroll
+  Private Sub field_yaxis_gutter_tbar_Scroll(ByVal sender As Object, ByVal e As EventArgs) Handles field_yaxis_gutter_tbar.Scroll
     Me.debugTextTrackerTrackerChanged(state_graph_visuals.axis_settings.yaxis_settings.gutter_pc, field_yaxis_gutter_tbox, field_yaxis_gutter_tbar)
   End Sub
   Private Sub field_yaxis_gutter_reset_Click(ByVal sender As Object, ByVal e As EventArgs) Handles field_yaxis_gutter_reset.Click
