@@ -595,8 +595,7 @@ Public Class classDataSeries
         Return 0
     End Function
     Function FD_strLookup(ByVal value As Integer) As String
-        Dim result As String = "F(" & CStr(value) & ") = " & CStr(Me.FD_LookupFDist(value))
-        Return result
+        Return "F(" & CStr(value) & ") = " & CStr(Me.FD_LookupFDist(value))
     End Function
     Sub FD_AddOrIncFrequency(ByVal value As Integer)
         Dim dp As classDataPoint

@@ -224,8 +224,7 @@ Public Class classDataSeriesCollection
     End Function
     Function DSC_TryGetDataSeriesByIndex(ByVal index As Integer) As classDataSeries
         If state_arraylist_ds.Count > index And index >= 0 Then
-            Dim cds As classDataSeries = state_arraylist_ds.Item(index)
-            Return cds
+            Return state_arraylist_ds.Item(index)
         End If
         Return Nothing
     End Function

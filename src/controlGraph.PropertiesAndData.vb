@@ -21,10 +21,7 @@ Partial Public Class controlGraph
     <System.ComponentModel.Description("set x-axis autoscale graphheight min pixels")> _
      Public Property GraphXAxisAutoScaleGraphHeightMin As Integer
         Get
-            Dim i As Integer
-
-            i = state_graph_visuals.axis_settings.xaxis_settings.ticks_minmax_screen.Min
-            Return i
+            Return state_graph_visuals.axis_settings.xaxis_settings.ticks_minmax_screen.Min
         End Get
 
         Set(ByVal value As Integer)
@@ -44,10 +41,7 @@ Partial Public Class controlGraph
     <System.ComponentModel.Description("set xaxis autoscale graphheight max pixels")> _
     Public Property GraphXAxisAutoScaleGraphHeightMax As Integer
         Get
-            Dim i As Integer
-
-            i = state_graph_visuals.axis_settings.xaxis_settings.ticks_minmax_screen.Max
-            Return i
+            Return state_graph_visuals.axis_settings.xaxis_settings.ticks_minmax_screen.Max
         End Get
 
         Set(ByVal value As Integer)
@@ -66,10 +60,7 @@ Partial Public Class controlGraph
      <System.ComponentModel.Description("set x-axis autoscale tickseed min")> _
   Public Property GraphXAxisAutoScaleTickSeedMin As Integer
         Get
-            Dim i As Integer
-
-            i = state_graph_visuals.axis_settings.xaxis_settings.ticks_minmax_seed.Min
-            Return i
+            Return state_graph_visuals.axis_settings.xaxis_settings.ticks_minmax_seed.Min
         End Get
 
         Set(ByVal value As Integer)
@@ -87,10 +78,7 @@ Partial Public Class controlGraph
       <System.ComponentModel.Description("set x-axis autoscale tickseed max")> _
     Public Property GraphXAxisAutoScaleTickSeedMax As Integer
         Get
-            Dim i As Integer
-
-            i = state_graph_visuals.axis_settings.xaxis_settings.ticks_minmax_seed.Max
-            Return i
+            Return state_graph_visuals.axis_settings.xaxis_settings.ticks_minmax_seed.Max
         End Get
 
         Set(ByVal value As Integer)
@@ -295,10 +283,7 @@ Public Property GraphYAxisGutter As Double
      <System.ComponentModel.Description("set yaxis autoscale graphheight min pixels")> _
     Public Property GraphYAxisAutoScaleGraphHeightMin As Integer
         Get
-            Dim i As Integer
-
-            i = state_graph_visuals.axis_settings.yaxis_settings.ticks_minmax_screen.Min
-            Return i
+            Return state_graph_visuals.axis_settings.yaxis_settings.ticks_minmax_screen.Min
         End Get
 
         Set(ByVal value As Integer)
@@ -316,10 +301,7 @@ Public Property GraphYAxisGutter As Double
      <System.ComponentModel.Description("set yaxis autoscale graphheight max pixels")> _
     Public Property GraphYAxisAutoScaleGraphHeightMax As Integer
         Get
-            Dim i As Integer
-
-            i = state_graph_visuals.axis_settings.yaxis_settings.ticks_minmax_screen.Max
-            Return i
+            Return state_graph_visuals.axis_settings.yaxis_settings.ticks_minmax_screen.Max
         End Get
 
         Set(ByVal value As Integer)
@@ -337,10 +319,7 @@ Public Property GraphYAxisGutter As Double
          <System.ComponentModel.Description("set yaxis autoscale tickseed min")> _
          Public Property GraphYAxisAutoScaleTickSeedMin As Integer
         Get
-            Dim i As Integer
-
-            i = state_graph_visuals.axis_settings.yaxis_settings.ticks_minmax_seed.Min
-            Return i
+            Return state_graph_visuals.axis_settings.yaxis_settings.ticks_minmax_seed.Min
         End Get
 
         Set(ByVal value As Integer)
@@ -357,10 +336,7 @@ Public Property GraphYAxisGutter As Double
          <System.ComponentModel.Description("set yaxis autoscale tickseed max")> _
          Public Property GraphYAxisAutoScaleTickSeedMax As Integer
         Get
-            Dim i As Integer
-
-            i = state_graph_visuals.axis_settings.yaxis_settings.ticks_minmax_seed.Max
-            Return i
+            Return state_graph_visuals.axis_settings.yaxis_settings.ticks_minmax_seed.Max
         End Get
 
         Set(ByVal value As Integer)

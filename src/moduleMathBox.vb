@@ -341,8 +341,7 @@ Module moduleMathBox
     ''' Returns the given percentage of a given value.
     ''' </summary>
     Public Function MathBoxDoublePercentOf(ByVal value As Double, ByVal pc As Double) As Double
-        Dim buffer As Double = value * (pc / 100.0)
-        Return buffer
+        Return value * (pc / 100.0)
     End Function
 
 #End Region
