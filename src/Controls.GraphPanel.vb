@@ -471,7 +471,7 @@ Partial Public Class controlGraph
                     ' NewLine and Paragraph both return X to state_origin.X, so state_origin marks
                     ' the left edge of the text block.
                     state_sp.X = state_origin.X
-                    state_sp.Y = CInt(state_sp.Y + state_font.Height)
+                    state_sp.Y = state_sp.Y + state_font.Height
                 Case enumSmartTextCursorMode.Paragraph
                     state_sp.X = state_origin.X
                     ' Paragraph steps 1.5 lines and rounds half to even. With Y = 100 and font

@@ -294,7 +294,7 @@ Module moduleMathBox
         vValue = value - vMin
         Dim vRatio As Double = vValue / vDelta
         '
-        Return CDbl(oMin + (oDelta * vRatio))
+        Return oMin + (oDelta * vRatio)
     End Function
 
     ''' <summary>
