@@ -697,7 +697,7 @@ Public Class formMain
     ''' This returns False only when creating a missing file throws. An existing file is left
     ''' untouched and counts as success.
     ''' </summary>
-    Private Function datalogTryCreateNewFile()
+    Private Function datalogTryCreateNewFile() As Boolean
         'create file with header line
         If Not File.Exists(state_datalog_filename) Then
             Try
